@@ -1,0 +1,50 @@
+Imports System.IO
+Imports System.Reflection
+
+Module modKompilierungsdatum
+
+    '2013-11-17 
+    Public Function PE_Kompilierungsdatum() As Date
+        ' Reads the link time stamp from the PE header of the running assembly's file.
+        Return p_Kompilierungsdatum([Assembly].GetExecutingAssembly().Location)
+    End Function
+
+
+    '2013-11-17
+    Private Function p_Kompilierungsdatum(ByVal PE_Filename As String) As Date
+        Try
+            ' Nothing gives Date.MinValue here. This is returned for a missing file, a wrong
+            ' header or any error.
+            If Not IO.File.Exists(PE_Filename) Then Return Nothing
+
+            ' Offset 60 holds the file offset of the PE signature, not a time.
+            Const c_PE_TimeStamp As Int32 = 60
+            Const c_PE_Header As String = "PE" & vbNullChar & vbNullChar
+
+            Using bin As New IO.BinaryReader(IO.File.OpenRead(PE_Filename))
+                bin.BaseStream.Seek(c_PE_TimeStamp, SeekOrigin.Begin)
+                Dim secondsSince1970 As Int32 = bin.ReadInt32()
+
+                bin.BaseStream.Seek(secondsSince1970, SeekOrigin.Begin)
+
+                Dim headerBytes As Char() = bin.ReadChars(c_PE_Header.Length)
+                Dim PE_Header_OK As String = New String(headerBytes)
+                If Not String.Equals(PE_Header_OK, c_PE_Header) Then Return Nothing
+                ' +8 skips the 4-byte signature, Machine (2) and NumberOfSections (2), reaching
+                ' TimeDateStamp, in seconds since 1970 UTC.
+                bin.BaseStream.Seek(secondsSince1970 + 8, SeekOrigin.Begin)
+
+                Dim linkTimeStamp As Int32 = bin.ReadInt32()
+                Dim kompilSecondsSine1970 As New DateTime(1970, 1, 1)
+                kompilSecondsSine1970 = kompilSecondsSine1970.AddSeconds(linkTimeStamp)
+                ' The date has Kind Unspecified, which ToLocalTime treats as UTC.
+                kompilSecondsSine1970 = kompilSecondsSine1970.ToLocalTime
+                Return kompilSecondsSine1970
+            End Using
+
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+
+End Module
