@@ -236,6 +236,18 @@ Public Class clsAnzeige
     End Property
 
 
+    ''' <summary>
+    ''' Height of one calendar header row, measured as p_Zeilenhöhe measures rows. It needs no
+    ''' Resize, because frmMain reads it from its constructor.
+    ''' </summary>
+    Public ReadOnly Property Kalender_Messstrichhöhe As Integer
+        Get
+            Using b As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(b)
+                Return p_Zeilenhöhe(g)
+            End Using
+        End Get
+    End Property
+
     Public Sub Resize_TabKopf(ByVal picBox As PictureBox)
         Using g As Graphics = picBox.CreateGraphics
             mTabK_Breite = g.VisibleClipBounds.Width

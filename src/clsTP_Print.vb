@@ -39,6 +39,21 @@ Public Class clsTP_Print
 
 #Region "Parameter und Variablen"
 #Region "Struktur Parameter"
+    ' Values as frmDrucken fills Par.KalKopf_Zeile1, KalKopf_Zeile2 (KALENDERKOPF_1_*, KALENDERKOPF_2_*)
+    ' and KalKopf_Zeile2_TE (1 erzwingen, 2 unterdrücken).
+    Public Enum enumTerminKopfZeile1 As Integer
+        YearMonth = 0
+        Year = 1
+    End Enum
+    Public Enum enumTerminKopfZeile2_UT As Integer
+        Tag = 0
+        KW = 1
+        Monat = 2
+    End Enum
+    Public Enum enumTerminKopfZeile2_TE As Integer
+        AllesAnzeigen = 1
+        OhneWESA = 2
+    End Enum
     ''' <summary>
     ''' Parameter is a structure, so assigning Par copies it. A caller must read Par back from this
     ''' instance after BerechneAnzahlDruckseiten. Values changed while printing, such as
@@ -256,9 +271,9 @@ Public Class clsTP_Print
         Dim bolKalBereich As Boolean = Par.KalVonBis And Par.KalVonBis_NurInnerhalb
 
         If bolTabBereich Or bolKalBereich Then
-            mEE_Index = gDok.ListeElementeSichtbarBereiche(bolTabBereich:=bolTabBereich,
-                                                           lngTab_VON:=Par.TabVonBis_NrVon, lngTab_BIS:=Par.TabVonBis_NrBis,
-                                                           bolKal_BEDINGT:=bolKalBereich, datKal_VON:=Par.KalVonBis_Von, datKal_BIS:=Par.KalVonBis_Bis)
+            mEE_Index = gDok.ListeElementeSichtbarBereiche(BereichTabelle:=bolTabBereich,
+                                                           TabelleNrVon:=Par.TabVonBis_NrVon, TabelleNrBis:=Par.TabVonBis_NrBis,
+                                                           BereichKalender:=bolKalBereich, KalenderVon:=Par.KalVonBis_Von, KalenderBis:=Par.KalVonBis_Bis)
         Else
             mEE_Index = gDok.ListeElementeSichtbar
         End If

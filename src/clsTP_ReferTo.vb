@@ -770,5 +770,14 @@ Partial Public Class clsTP_ReferTo
         Return mTxt
     End Function
 
+    ''' <summary>
+    ''' End date of an element for the end-to-end arrow. A milestone ends the day before its start,
+    ''' as in the start-side cases above.
+    ''' </summary>
+    Private Function Datum_Ende(ByVal E_ix As Integer) As Date
+        Dim E As clsTP.E_Element = gDok.Element(E_ix)
+        If E.IstMeilenstein Then Return E.Beginn.AddDays(-1)
+        Return E.EndeDatum
+    End Function
 
 End Class

@@ -1062,6 +1062,49 @@ gTitel_MsgBox)
         p_ElementEigenschaften(mAktuellesElementIndex)
     End Sub
 
+    ''' <summary>
+    ''' Opens the element's dialog on a copy. Only OK puts the copy in its place, with an undo
+    ''' entry holding the element as it was.
+    ''' </summary>
+    Private Sub p_ElementEigenschaften(ElementIndex As Integer)
+        Dim alt As clsTP.E_Element = gDok.Element(ElementIndex)
+        If alt Is Nothing Then Exit Sub
+        Dim e As clsTP.E_Element = alt.DeepCopy
+
+        Dim ok As Boolean
+        If alt.ElementTyp = clsTP.enumElementTyp.Sammelvorgang Then
+            Using f As New frmSammelvorgang
+                ok = f.Aufruf(e, alt.ElementTyp)
+            End Using
+        Else
+            Using f As New frmVorgang
+                ok = f.Aufruf(e, alt.ElementTyp)
+            End Using
+        End If
+        If Not ok Then Exit Sub
+
+        gDok.Element(ElementIndex) = e
+        GoBack_Elem_geändert("Eigenschaften ändern", alt.Text, ElementIndex, alt)
+        p_AbhängigkeitTesten()
+        p_NeuAnzeigen_Tabelle_und_Kalender()
+    End Sub
+
+    ''' <summary>
+    ''' Changes the duration of a task or subtask by Änderung days, not below 0 (a milestone). A
+    ''' summary task is left alone.
+    ''' </summary>
+    Private Sub p_Dauer_Ändern_und_Anzeigen(ElementIndex As Integer, Änderung As Integer)
+        Dim e As clsTP.E_Element = gDok.Element(ElementIndex)
+        If e Is Nothing OrElse e.IstSammelvorgang Then Exit Sub
+        Dim Dauer As Integer = Math.Max(0, e.Dauer + Änderung)
+        If Dauer = e.Dauer Then Exit Sub
+
+        GoBack_Elem_geändert("Dauer ändern", e.Text, ElementIndex, e.DeepCopy)
+        e.Dauer = Dauer
+        p_AbhängigkeitTesten()
+        p_NeuAnzeigen_Tabelle_und_Kalender()
+    End Sub
+
     Private Sub mnuE_VorgangEinfügen_DropDownOpening(sender As Object, e As EventArgs) Handles mnuE_VorgangEinfügen.DropDownOpening
         Dim ElementAnzahlIstNull As Boolean = (gDok.ElementAnzahl = 0)
 
@@ -2236,6 +2279,39 @@ gTitel_MsgBox)
         ' -- neu Anzeigen
         p_AbhängigkeitTesten()
         p_NeuAnzeigen_Tabelle_und_Kalender()
+    End Sub
+
+    ''' <summary>
+    ''' Undoes GoBack(0): a deleted element goes back to ix, a changed one is replaced by the stored
+    ''' copy, inserted ones are removed, and a move is reversed by the move in the other direction.
+    ''' </summary>
+    Private Sub GoBack_GoBack_fkt()
+        With GoBack(0)
+            Select Case .fkt
+                Case 1
+                    If .ix < gDok.ElementAnzahl Then
+                        mAktuellesElementIndex = gDok.ElementEinfügen(.elem, .ix, False)
+                    Else
+                        mAktuellesElementIndex = gDok.ElementEinfügen(.elem, .ix - 1, True)
+                    End If
+                Case 2
+                    gDok.Element(.ix) = .elem
+                    mAktuellesElementIndex = .ix
+                Case 3
+                    For i As Integer = 1 To .anz
+                        gDok.ElementLöschen(.ix)
+                    Next
+                    mAktuellesElementIndex = Math.Min(.ix, gDok.ElementAnzahl - 1)
+                Case 4
+                    Dim ix As Integer = .ix
+                    If .anz < 0 Then
+                        p_Element_VerschiebenNachUnten(ix)
+                    Else
+                        p_Element_VerschiebenNachOben(ix)
+                    End If
+                    mAktuellesElementIndex = ix
+            End Select
+        End With
     End Sub
 
     Private Sub p_GoBack_add(text As String, fkt As Integer, ix As Integer, anz As Integer, elem As clsTP.E_Element)
