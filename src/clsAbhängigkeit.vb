@@ -98,7 +98,12 @@ Public Class clsAbhängigkeit
                 Case "AE" : D = Anfang.AddDays(-1)
                 Case Else : Continue For
             End Select
-            If a.Diff <> 0 Then D = gDok.DatumNachXTagen(D, a.Diff, Not a.Diff_fT)
+            If a.Diff <> 0 Then
+                ' DatumNachXTagen leaves its last step unchecked: it is moved on in the direction
+                ' of the shift.
+                D = gDok.DatumNachXTagen(D, a.Diff, Not a.Diff_fT)
+                If Not a.Diff_fT Then D = gDok.DatumNächsterArbeitstag(D, a.Diff < 0)
+            End If
             ' EE and AE give the end; the start follows from it and the element's own duration.
             If a.Typ = "EE" Or a.Typ = "AE" Then D = gDok.DatumElementAnfang(D, E.Dauer, E.FTage)
             If Not E.FTage Then D = gDok.DatumNächsterArbeitstag(D)

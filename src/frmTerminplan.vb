@@ -316,7 +316,9 @@ Public Class frmTerminplan
 
         Dim Doc As clsTP = New clsTP
         Try
-            Doc.Dok_XMLString = System.IO.File.ReadAllText(Datei)
+            Dim Inhalt As String = Nothing
+            gReadBRIROTECFile(Datei, Inhalt)
+            Doc.Dok_XMLString = Inhalt
             If Doc.TP.Head.Feiertage.Feiertag IsNot Nothing Then
                 For Each F_ As clsTP.DokTP.E_Head.E_Feiertage.E_Feiertag In Doc.TP.Head.Feiertage.Feiertag
                     Dim Zeile As Integer = dgvFeiertage.Rows.Add

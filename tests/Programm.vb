@@ -89,8 +89,56 @@ Friend Module Programm
         d.Fertig()
     End Sub
 
+    ''' <summary>
+    ''' The bars as the last paint of the calendar recorded them, by element index.
+    ''' </summary>
+    Public Function Balken(f As frmMain) As Dictionary(Of Integer, RectangleF)
+        f.picKal.Refresh()
+        Application.DoEvents()
+        Dim d As New Dictionary(Of Integer, RectangleF)
+        Dim Rect() As RectangleF = Feld(f, "_KalBlk_Rect"), EId() As Integer = Feld(f, "_KalBlk_EId")
+        For i As Integer = 0 To CInt(Feld(f, "_KalBlk_Anz")) - 1
+            d(EId(i)) = Rect(i)
+        Next
+        Return d
+    End Function
+
+    Public Function Feld(o As Object, Name As String) As Object
+        Return o.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o)
+    End Function
+
+    Private Sub p_Ereignis(c As Control, Methode As String, e As EventArgs)
+        GetType(Control).GetMethod(Methode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A click on the table row of the element, as the user selects it.</summary>
+    Public Sub Auswählen(f As frmMain, ElementIndex As Integer)
+        Dim r As RectangleF = Balken(f)(ElementIndex)
+        p_Ereignis(f.picTab, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 150, CInt(r.Top + r.Height / 2), 0))
+    End Sub
+
+    ''' <summary>A key pressed in the main window (KeyPreview).</summary>
+    Public Sub Taste(f As frmMain, Tasten As Keys)
+        p_Ereignis(f, "OnKeyDown", New KeyEventArgs(Tasten))
+    End Sub
+
+    ''' <summary>
+    ''' Presses the left mouse button at (x1, y1), drags to (x2, y2) and lets go, as the user does.
+    ''' </summary>
+    Public Sub Maus(c As Control, x1 As Single, y1 As Single, x2 As Single, y2 As Single)
+        p_Ereignis(c, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(x1), CInt(y1), 0))
+        For s As Integer = 1 To 5
+            Dim x As Integer = CInt(x1 + (x2 - x1) * s / 5), y As Integer = CInt(y1 + (y2 - y1) * s / 5)
+            p_Ereignis(c, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, x, y, 0))
+        Next
+        p_Ereignis(c, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(x2), CInt(y2), 0))
+    End Sub
+
     Public Function Temp(Name As String) As String
-        Return IO.Path.Combine(IO.Path.GetTempPath(), "brirotec-test-" & Name & ".brirotec")
+        Dim Pfad As String = IO.Path.Combine(IO.Path.GetTempPath(), "brirotec-test-" & Name & ".brirotec")
+        IO.File.Delete(Pfad)
+        Return Pfad
     End Function
 
 End Module
