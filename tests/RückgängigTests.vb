@@ -1,0 +1,156 @@
+''' <summary>
+''' Editing, moving, deleting and inserting through frmMain's menus, and Extras > Rückgängig.
+''' </summary>
+Public Class RückgängigTests
+
+    Private Shared Sub Rückgängig(f As frmMain)
+        f.mnuExtras.ShowDropDown()
+        f.mnuRückgängig.DropDownItems(0).PerformClick()
+        f.mnuExtras.HideDropDown()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function Texte() As String
+        Return String.Join(",", Enumerable.Range(0, gDok.ElementAnzahl).Select(Function(i) gDok(i).Text & CInt(gDok(i).ElementTyp)))
+    End Function
+
+    ''' <summary>A plan with the elements given as text and type (V, S, T), each a day long.</summary>
+    Private Shared Function Plan(ParamArray Elemente() As String) As frmMain
+        Dim f As frmMain = Start()
+        NeuerPlan(f, Temp("undo"))
+        For i As Integer = 0 To Elemente.Length - 1
+            Dim Typ As clsTP.enumElementTyp = InStr("VST", Elemente(i)(0))
+            gDok.ElementEinfügen(New clsTP.E_Element With {.ElementTyp = Typ, .Text = Elemente(i), .Beginn = #1/4/2027#, .Dauer = 1}, i - 1, True)
+        Next
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub Eigenschaften_Dauer_und_Abhängigkeit_ändern_und_zurücknehmen()
+        Ausführen(Sub()
+                      Dim f As frmMain = Plan("V1", "V2")
+                      Auswählen(f, 1)
+                      Dim d As New Dialoge()
+                      d.Bei("frmVorgang", Sub(v As frmVorgang)
+                                              v.tbxText.Text = "Neu"
+                                              v.tbxDauer.Text = "4"
+                                              v.btnOK.PerformClick()
+                                          End Sub)
+                      f.mnuE_Eigenschaften.PerformClick()
+                      d.Fertig()
+                      Assert.Equal("Neu", gDok(1).Text)
+                      Assert.Equal(4, gDok(1).Dauer)
+                      Rückgängig(f)
+                      Assert.Equal("V2", gDok(1).Text)
+                      Assert.Equal(1, gDok(1).Dauer)
+
+                      ' Cancel changes nothing
+                      d = New Dialoge().Bei("frmVorgang", Sub(v As frmVorgang)
+                                                              v.tbxText.Text = "Nicht"
+                                                              v.btnAbbrechen.PerformClick()
+                                                          End Sub)
+                      f.mnuE_Eigenschaften.PerformClick()
+                      d.Fertig()
+                      Assert.Equal("V2", gDok(1).Text)
+
+                      Dim k = Balken(f)
+                      Maus(f.picKal, k(0).Right - 2, k(0).Top + 3, k(1).Left + 2, k(1).Top + 3)
+                      Assert.NotNull(gDok(1).Abh)
+                      Assert.Equal(#1/5/2027#, gDok(1).Beginn)
+                      Rückgängig(f)
+                      Assert.Null(gDok(1).Abh)
+
+                      gOption_DauerImKalenderAnzeigen = True
+                      Taste(f, Keys.Control Or Keys.Add)
+                      Assert.Equal(2, gDok(1).Dauer)
+                      Taste(f, Keys.Control Or Keys.Subtract)
+                      Taste(f, Keys.Control Or Keys.Subtract)
+                      Taste(f, Keys.Control Or Keys.Subtract)
+                      Assert.Equal(0, gDok(1).Dauer)
+                      gOption_DauerImKalenderAnzeigen = False
+                      Rückgängig(f)
+                      Rückgängig(f)
+                      Assert.Equal(2, gDok(1).Dauer)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Einfügen_auch_mehrerer_Vorgänge_und_Löschen_zurücknehmen()
+        Ausführen(Sub()
+                      Dim f As frmMain = Plan("V1", "V2")
+                      Auswählen(f, 0)
+                      VorgangEinfügen(f, "X", 2)
+                      Assert.Equal("V11,X1,V21", Texte())
+                      Rückgängig(f)
+                      Assert.Equal("V11,V21", Texte())
+
+                      Auswählen(f, 0)
+                      Dim d As New Dialoge()
+                      d.Bei("frmMVorgängeEinfügen", Sub(m As frmMVorgängeEinfügen)
+                                                        m.cbxZeilenformat.SelectedIndex = 1
+                                                        m.rtbListe.Text = "A" & vbTab & "2" & vbLf & "B" & vbTab & "3" & vbLf & "C" & vbTab & "1"
+                                                        m.chkInklEAAbh.Checked = True
+                                                        m.btnOK.PerformClick()
+                                                    End Sub)
+                      f.mnuE_MV_EinfügenUnterhalb.PerformClick()
+                      d.Fertig()
+                      Assert.Equal("V11,A1,B1,C1,V21", Texte())
+                      Assert.Equal(3, gDok(2).Dauer)
+                      Assert.Equal(gDok(1).ID, gDok(2).Abh(0).E_ID)
+                      Assert.Equal(gDok.DatumBis(1).AddDays(1), gDok(2).Beginn)
+                      Rückgängig(f)
+                      Assert.Equal("V11,V21", Texte())
+
+                      Auswählen(f, 0)
+                      Dim ID As Integer = gDok(0).ID
+                      d = New Dialoge().Meldung(DialogResult.Yes)
+                      f.mnuE_Löschen.PerformClick()
+                      d.Fertig()
+                      Assert.Equal("V21", Texte())
+                      Rückgängig(f)
+                      Assert.Equal("V11,V21", Texte())
+                      Assert.Equal(ID, gDok(0).ID)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Verschieben_mit_Gruppenregeln_und_zurücknehmen()
+        Ausführen(Sub()
+                      Dim f As frmMain = Plan("V1", "S", "T1", "V2")
+                      ' V2 below the subtask joins the group, and leaves it again on undo
+                      Auswählen(f, 3)
+                      Taste(f, Keys.Control Or Keys.Up)
+                      Assert.Equal("V11,S2,T13,V23", Texte())
+                      Rückgängig(f)
+                      Assert.Equal("V11,S2,T13,V21", Texte())
+
+                      ' V1 above the open summary steps in as its first subtask
+                      Auswählen(f, 0)
+                      Taste(f, Keys.Control Or Keys.Down)
+                      Assert.Equal("S2,V13,T13,V21", Texte())
+                      Rückgängig(f)
+                      Assert.Equal("V11,S2,T13,V21", Texte())
+
+                      ' the subtask moves above its summary and becomes a task
+                      Auswählen(f, 2)
+                      Taste(f, Keys.Control Or Keys.Up)
+                      Assert.Equal("V11,T11,S2,V21", Texte())
+                      Rückgängig(f)
+                      Assert.Equal("V11,S2,T13,V21", Texte())
+
+                      ' a collapsed summary moves as one block past a task, both ways
+                      gDok(1).Verbergen = True
+                      Auswählen(f, 1)
+                      Taste(f, Keys.Control Or Keys.Down)
+                      Assert.Equal("V11,V21,S2,T13", Texte())
+                      Taste(f, Keys.Control Or Keys.Up)
+                      Taste(f, Keys.Control Or Keys.Up)
+                      Assert.Equal("S2,T13,V11,V21", Texte())
+                      Rückgängig(f)
+                      Rückgängig(f)
+                      Rückgängig(f)
+                      Assert.Equal("V11,S2,T13,V21", Texte())
+                  End Sub)
+    End Sub
+
+End Class
