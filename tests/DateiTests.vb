@@ -1,0 +1,90 @@
+''' <summary>
+''' Datei > Neu, Speichern, Öffnen (also from the command line), a damaged file, and the holidays
+''' imported from another plan in Terminplan > Eigenschaften.
+''' </summary>
+Public Class DateiTests
+
+    <Fact>
+    Public Sub Speichern_und_Öffnen_behalten_Feiertage_Arbeitstage_und_Abhängigkeiten()
+        Ausführen(Sub()
+                      Dim f As frmMain = Start()
+                      Dim Datei As String = Temp("rund")
+                      NeuerPlan(f, Datei, "Rund")
+                      gDok.Feiertage = "2027-01-11" & vbTab & "2027-01-12" & vbTab & "Ferien"
+                      gDok.TP.Doc.Arbeitstage = "1111110"
+                      VorgangEinfügen(f, "A", 3, #1/6/2027#)
+                      VorgangEinfügen(f, "B", 2, #1/4/2027#)
+                      gDok(1).Abh = {New clsTP.E_Element.E_Element_Abh With {.Typ = "EA", .E_ID = gDok(0).ID, .Diff = 1}}
+                      f.mnuSpeichern.PerformClick()
+
+                      ' closing asks whether to save: No, and yes, discard
+                      Dim d As New Dialoge()
+                      d.Meldung(DialogResult.No).Meldung(DialogResult.Yes)
+                      f.mnuSchliessen.PerformClick()
+                      d.Fertig()
+                      Assert.False(gDok.TerminplanVorhanden)
+
+                      d = New Dialoge().Datei(Datei)
+                      f.mnuÖffnen.PerformClick()
+                      d.Fertig()
+                      Assert.Equal("Rund", gDok.TP.Doc.DokName)
+                      Assert.True(gDok.IstFeiertag(#1/12/2027#))
+                      Assert.False(gDok.IstWochenende(#1/9/2027#))
+                      Assert.Equal("EA", gDok(1).Abh(0).Typ)
+                      ' A ends Friday 8, Saturday 9 works; one more working day past Sunday and the
+                      ' holidays: Wednesday 13
+                      Assert.Equal(#1/13/2027#, gDok(1).Beginn)
+                      Assert.Contains("[ " & Datei & " ]", f.Text)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Beschädigte_Datei_wird_gemeldet()
+        Ausführen(Sub()
+                      Dim f As frmMain = Start()
+                      Dim Datei As String = Temp("kaputt")
+                      IO.File.WriteAllText(Datei, "kein zip")
+                      Dim d As New Dialoge()
+                      d.Datei(Datei).Meldung()
+                      f.mnuÖffnen.PerformClick()
+                      d.Fertig()
+                      Assert.StartsWith("Fehler beim Öffnen der Datei", d.Meldungen(0))
+
+                      ' a zip whose XML holds no plan
+                      gSaveBRIROTECFile(Datei, "<BRIROTEC/>")
+                      d = New Dialoge().Datei(Datei).Meldung()
+                      f.mnuÖffnen.PerformClick()
+                      d.Fertig()
+                      Assert.Equal("Die eingelesene Datei ist fehlerhaft.", d.Meldungen(0))
+                      Assert.False(gDok.TerminplanVorhanden)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Feiertage_aus_anderem_Plan_importieren()
+        Ausführen(Sub()
+                      Dim f As frmMain = Start()
+                      Dim Quelle As String = Temp("quelle")
+                      NeuerPlan(f, Quelle, "Quelle")
+                      gDok.Feiertage = "2027-12-24" & vbTab & "2027-12-26" & vbTab & "Weihnachten"
+                      f.mnuSpeichern.PerformClick()
+                      Dim d As Dialoge = New Dialoge().Meldung(DialogResult.No).Meldung(DialogResult.Yes)
+                      f.mnuSchliessen.PerformClick()
+                      d.Fertig()
+
+                      NeuerPlan(f, Temp("ziel"), "Ziel")
+                      d = New Dialoge()
+                      d.Bei("frmTerminplan", Sub(t As frmTerminplan)
+                                                   t.TabControl1.SelectedTab = t.TabPageFeiertage
+                                                   t.btnImportieren.PerformClick()
+                                               End Sub)
+                      d.Datei(Quelle)
+                      d.Bei("frmTerminplan", Sub(t As frmTerminplan) t.btnOK.PerformClick())
+                      f.mnuEigenschaften.PerformClick()
+                      d.Fertig()
+                      Assert.Equal("Weihnachten", gDok.TP.Head.Feiertage.Feiertag(0).Text)
+                      Assert.True(gDok.IstFeiertag(#12/25/2027#))
+                  End Sub)
+    End Sub
+
+End Class
