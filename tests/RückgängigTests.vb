@@ -114,6 +114,19 @@ Public Class RückgängigTests
     End Sub
 
     <Fact>
+    Public Sub Sammelvorgang_mit_Teilvorgängen_wird_nicht_gelöscht()
+        Ausführen(Sub()
+                      Dim f As frmMain = Plan("S", "T1")
+                      Auswählen(f, 0)
+                      Dim d As Dialoge = New Dialoge().Meldung()
+                      f.mnuE_Löschen.PerformClick()
+                      d.Fertig()
+                      Assert.StartsWith("Ein Sammelvorgang kann nur gelöscht werden", d.Meldungen(0))
+                      Assert.Equal("S2,T13", Texte())
+                  End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Verschieben_mit_Gruppenregeln_und_zurücknehmen()
         Ausführen(Sub()
                       Dim f As frmMain = Plan("V1", "S", "T1", "V2")
