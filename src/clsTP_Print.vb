@@ -331,7 +331,11 @@ Public Class clsTP_Print
 
                 'Kalendergrössen berechnen
                 '-------------------------------------------------------
-                Using g1 As Graphics = prtdoc.PrinterSettings.CreateMeasurementGraphics
+                ' Mono has no CreateMeasurementGraphics: measured in hundredths of an inch, the unit of
+                ' the printer's page graphics.
+                Using bmp As New Bitmap(1, 1), g1 As Graphics = Graphics.FromImage(bmp)
+                    g1.PageUnit = GraphicsUnit.Inch
+                    g1.PageScale = 0.01F
                     Using font As New Font(familyName:=Par.Schriftart, emSize:=Par.Schriftgrösse)
                         Par.KalZeilenhöhe = p_Kalendergrösse_Zeilenhöhe(g1, font)
                         Par.KalZeichenbreite = p_Kalendergrösse_Zeichenbreite(g1, font)

@@ -896,15 +896,19 @@ Public Class frmDrucken
                 .Landscape = PrintTP.Par.Querformat
                 .Margins = PrintTP.Par.Ränder
             End With
-            ' With this set, drawing coordinates start at the top-left margin rather than at the
-            ' paper edge.
-            .OriginAtMargins = True
         End With
         '
         PrintTP.Initialisieren()
         Return PrintTP.Par.IstOK
     End Function
     Private Sub pd_PrintPage(sender As Object, e As PrintPageEventArgs)
+        ' Drawing starts at the top-left margin, in hundredths of an inch. Mono ignores
+        ' OriginAtMargins, keeps one Graphics for all pages and sets text in points on the page unit
+        ' Display, so each page is drawn in points scaled to hundredths of an inch.
+        e.Graphics.ResetTransform()
+        e.Graphics.PageUnit = GraphicsUnit.Point
+        e.Graphics.ScaleTransform(0.72F, 0.72F)
+        e.Graphics.TranslateTransform(e.MarginBounds.Left, e.MarginBounds.Top)
         'Seite drucken?
         If PrintTP.DruckeSeite(e.Graphics) Then
             ' PrintPage is raised again for as long as DruckeSeite reports that another page
