@@ -118,4 +118,20 @@ Public Class AbhängigkeitTests
                   End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Puffer_zählt_Arbeitstage_bis_zum_Nachfolger()
+        ' B ends Thursday 7 and D starts Tuesday 12, which ends last: Friday 8 is the one working day between.
+        Plan(Element("A", #1/4/2027#, 1), Element("B", #1/5/2027#, 3, Abh("EA", 1)), Element("C", #1/4/2027#, 1),
+             Element("D", #1/12/2027#, 1, Abh("EA", 2), Abh("EA", 3)), Element("M", #1/4/2027#, 0))
+        Assert.Equal(1, gDok.Puffer(1))
+        Assert.Equal(4, gDok.Puffer(2))
+        Assert.Equal(0, gDok.Puffer(3))
+        Assert.Equal(0, gDok.Puffer(0))
+        Assert.Equal(1, gDok.PufferGesamt(0))
+        Assert.Equal(-1, gDok.Puffer(4))
+        ' counted in continuous days: 8 to 11
+        gDok(1).FTage = True
+        Assert.Equal(4, gDok.Puffer(1))
+    End Sub
+
 End Class

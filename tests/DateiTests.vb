@@ -35,6 +35,27 @@ Public Class DateiTests
                       ' holidays: Wednesday 13
                       Assert.Equal(#1/13/2027#, gDok(1).Beginn)
                       Assert.Contains("[ " & Datei & " ]", f.Text)
+
+                      ' Speichern unter: a second file, named in the title
+                      Dim Kopie As String = Temp("kopie")
+                      d = New Dialoge().Datei(Kopie)
+                      f.mnuSpeichernUnter.PerformClick()
+                      d.Fertig()
+                      Assert.True(IO.File.Exists(Kopie))
+                      Assert.Contains("[ " & Kopie & " ]", f.Text)
+
+                      ' the file named on the command line, as the start opens it after the login
+                      f = Start()
+                      GetType(frmMain).GetMethod("p_DateiÖffnenBeiProgrammstart", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Kopie})
+                      Assert.Equal("Rund", gDok.TP.Doc.DokName)
+                      Assert.Equal("EA", gDok(1).Abh(0).Typ)
+
+                      ' Programm beenden saves
+                      gDok.TP.Doc.DokName = "Beendet"
+                      f.mnuBeenden.PerformClick()
+                      Dim Inhalt As String = Nothing
+                      Assert.True(gReadBRIROTECFile(Kopie, Inhalt))
+                      Assert.Contains("DokName=""Beendet""", Inhalt)
                   End Sub)
     End Sub
 
@@ -61,7 +82,7 @@ Public Class DateiTests
     End Sub
 
     <Fact>
-    Public Sub Feiertage_aus_anderem_Plan_importieren()
+    Public Sub Eigenschaften_mit_Feiertagen_aus_anderem_Plan()
         Ausführen(Sub()
                       Dim f As frmMain = Start()
                       Dim Quelle As String = Temp("quelle")
@@ -79,11 +100,21 @@ Public Class DateiTests
                                                    t.btnImportieren.PerformClick()
                                                End Sub)
                       d.Datei(Quelle)
-                      d.Bei("frmTerminplan", Sub(t As frmTerminplan) t.btnOK.PerformClick())
+                      d.Bei("frmTerminplan", Sub(t As frmTerminplan)
+                                                   ' an earlier holiday, sorted to the top; Saturday works; slack column shown
+                                                   t.dgvFeiertage.Rows.Add(#5/1/2027#.ToShortDateString, Nothing, "Tag der Arbeit")
+                                                   t.btnSortieren.PerformClick()
+                                                   t.chkATSa.Checked = True
+                                                   t.chkSpaP.Checked = True
+                                                   t.btnOK.PerformClick()
+                                               End Sub)
                       f.mnuEigenschaften.PerformClick()
                       d.Fertig()
-                      Assert.Equal("Weihnachten", gDok.TP.Head.Feiertage.Feiertag(0).Text)
+                      Assert.Equal("Tag der Arbeit", gDok.TP.Head.Feiertage.Feiertag(0).Text)
+                      Assert.Equal("Weihnachten", gDok.TP.Head.Feiertage.Feiertag(1).Text)
                       Assert.True(gDok.IstFeiertag(#12/25/2027#))
+                      Assert.False(gDok.IstWochenende(#1/9/2027#))
+                      Assert.Contains("P", gDok.TP.Doc.SpaltenCode)
                   End Sub)
     End Sub
 

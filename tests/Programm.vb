@@ -135,6 +135,21 @@ Friend Module Programm
         p_Ereignis(c, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(x2), CInt(y2), 0))
     End Sub
 
+    Public Function Texte() As String
+        Return String.Join(",", Enumerable.Range(0, gDok.ElementAnzahl).Select(Function(i) gDok(i).Text & CInt(gDok(i).ElementTyp)))
+    End Function
+
+    ''' <summary>A plan with the elements given as text and type (V, S, T), each a day long.</summary>
+    Public Function Plan(ParamArray Elemente() As String) As frmMain
+        Dim f As frmMain = Start()
+        NeuerPlan(f, Temp("plan"))
+        For i As Integer = 0 To Elemente.Length - 1
+            Dim Typ As clsTP.enumElementTyp = InStr("VST", Elemente(i)(0))
+            gDok.ElementEinfügen(New clsTP.E_Element With {.ElementTyp = Typ, .Text = Elemente(i), .Beginn = #1/4/2027#, .Dauer = 1}, i - 1, True)
+        Next
+        Return f
+    End Function
+
     Public Function Temp(Name As String) As String
         Dim Pfad As String = IO.Path.Combine(IO.Path.GetTempPath(), "brirotec-test-" & Name & ".brirotec")
         IO.File.Delete(Pfad)

@@ -10,21 +10,6 @@ Public Class RückgängigTests
         Application.DoEvents()
     End Sub
 
-    Private Shared Function Texte() As String
-        Return String.Join(",", Enumerable.Range(0, gDok.ElementAnzahl).Select(Function(i) gDok(i).Text & CInt(gDok(i).ElementTyp)))
-    End Function
-
-    ''' <summary>A plan with the elements given as text and type (V, S, T), each a day long.</summary>
-    Private Shared Function Plan(ParamArray Elemente() As String) As frmMain
-        Dim f As frmMain = Start()
-        NeuerPlan(f, Temp("undo"))
-        For i As Integer = 0 To Elemente.Length - 1
-            Dim Typ As clsTP.enumElementTyp = InStr("VST", Elemente(i)(0))
-            gDok.ElementEinfügen(New clsTP.E_Element With {.ElementTyp = Typ, .Text = Elemente(i), .Beginn = #1/4/2027#, .Dauer = 1}, i - 1, True)
-        Next
-        Return f
-    End Function
-
     <Fact>
     Public Sub Eigenschaften_Dauer_und_Abhängigkeit_ändern_und_zurücknehmen()
         Ausführen(Sub()
@@ -110,6 +95,35 @@ Public Class RückgängigTests
                       Rückgängig(f)
                       Assert.Equal("V11,V21", Texte())
                       Assert.Equal(ID, gDok(0).ID)
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Sammelvorgang_und_Teilvorgang_einfügen()
+        Ausführen(Sub()
+                      Dim f As frmMain = Plan("V1", "V2")
+                      Auswählen(f, 1)
+                      Dim d As New Dialoge()
+                      d.Bei("frmSammelvorgang", Sub(s As frmSammelvorgang)
+                                                    s.tbxText.Text = "S"
+                                                    s.btnOK.PerformClick()
+                                                End Sub)
+                      f.mnuE_SammelvorgangEinfügenOberhalb.PerformClick()
+                      d.Fertig()
+                      Assert.Equal("V11,S2,V21", Texte())
+
+                      ' an empty summary, selected, takes the new task as its subtask
+                      Auswählen(f, 1)
+                      d = New Dialoge()
+                      d.Bei("frmVorgang", Sub(v As frmVorgang)
+                                              v.tbxText.Text = "T"
+                                              v.tbxDauer.Text = "3"
+                                              v.btnOK.PerformClick()
+                                          End Sub)
+                      f.mnuE_TeilvorgangHinzufügen.PerformClick()
+                      d.Fertig()
+                      Assert.Equal("V11,S2,T3,V21", Texte())
+                      Assert.Equal(3, gDok.AnzahlArbeitstage(gDok.DatumVon(1), gDok.DatumBis(1)))
                   End Sub)
     End Sub
 

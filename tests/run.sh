@@ -3,6 +3,7 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 dotnet build BRIROTEC.Tests.vbproj -nologo -v q || exit 1
+dotnet build ../stubs/WebStub.vbproj -nologo -v q || exit 1
 pkgs=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 out=$(mktemp)
 xvfb-run -a -s "-screen 0 1280x1024x24" \
