@@ -115,6 +115,20 @@ Public Class AbhängigkeitTests
                       gOption_DauerImKalenderAnzeigen = False
                       Assert.Equal(4, gDok(0).Dauer)
                       Assert.Equal(#1/12/2027#, gDok(1).Beginn)
+
+                      ' the context menu on the arrow's end removes the dependency
+                      b = Balken(f)(1)
+                      Dim p As Point = Nothing
+                      For x As Integer = CInt(b.Left) - 15 To CInt(b.Left) + 5
+                          For y As Integer = CInt(b.Top) - 5 To CInt(b.Bottom) + 5
+                              If p.IsEmpty AndAlso gAnzeige.AbhängigkeitsEndpunkt(x, y) Then p = New Point(x, y)
+                          Next
+                      Next
+                      Assert.False(p.IsEmpty)
+                      GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.picKal, {New MouseEventArgs(MouseButtons.Right, 1, p.X, p.Y, 0)})
+                      f.ctx3mnu_AbhängigkeitEntfernen.DropDownItems(0).PerformClick()
+                      f.ctx3mnu_Element.Close()
+                      Assert.Null(gDok(1).Abh)
                   End Sub)
     End Sub
 

@@ -99,6 +99,33 @@ Public Class RückgängigTests
     End Sub
 
     <Fact>
+    Public Sub Liste_mit_Code_und_Dauer_ohne_Verkettung_und_fehlerhafter_Zeile()
+        Ausführen(Sub()
+                      Dim f As frmMain = Plan("V1")
+                      Auswählen(f, 0)
+                      Dim d As New Dialoge()
+                      d.Bei("frmMVorgängeEinfügen", Sub(m As frmMVorgängeEinfügen)
+                                                        m.cbxZeilenformat.SelectedIndex = 3
+                                                        m.rtbListe.Text = "K1" & vbTab & "A" & vbTab & "zwei"
+                                                        m.btnOK.PerformClick()
+                                                    End Sub).Meldung() _
+                       .Bei("frmMVorgängeEinfügen", Sub(m As frmMVorgängeEinfügen)
+                                                        m.rtbListe.Text = "K1" & vbTab & "A" & vbTab & "2" & vbLf & vbTab & "B"
+                                                        m.chkInklEAAbh.Checked = False
+                                                        m.btnOK.PerformClick()
+                                                    End Sub)
+                      f.mnuE_MV_EinfügenUnterhalb.PerformClick()
+                      d.Fertig()
+                      Assert.StartsWith("Die Zeile 1 ist gemäss dem Zeilenformat ungültig.", d.Meldungen(0))
+                      Assert.Equal("V11,A1,B1", Texte())
+                      Assert.Equal("K1", gDok(1).Code)
+                      Assert.Equal(2, gDok(1).Dauer)
+                      Assert.Equal(0, gDok(2).Dauer)
+                      Assert.Null(gDok(2).Abh)
+                  End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Sammelvorgang_und_Teilvorgang_einfügen()
         Ausführen(Sub()
                       Dim f As frmMain = Plan("V1", "V2")
