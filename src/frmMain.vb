@@ -2177,6 +2177,13 @@ gTitel_MsgBox)
         End If
     End Sub
 
+    ' Mono hands the wheel to the form, with a position relative to the box under the mouse. It is
+    ' passed on to that box as on Windows 7, at the mouse position.
+    Private Sub frmMain_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
+        Dim p As Point = PointToClient(MousePosition)
+        p_Win7_MausradTesten(sender, New MouseEventArgs(e.Button, e.Clicks, p.X, p.Y, e.Delta))
+    End Sub
+
     ''' <summary>
     ''' Translates the position from the label to screen coordinates and finds which of picTab or
     ''' picKal contains it. The event is replayed there with coordinates relative to that control.

@@ -69,6 +69,20 @@ Public Class AnsichtTests
     End Sub
 
     <Fact>
+    Public Sub Mausrad_über_der_Tabelle_blättert_die_Zeilen()
+        Ausführen(Sub()
+                      Dim f As frmMain = Plan(Enumerable.Range(1, 60).Select(Function(i) "V" & i).ToArray())
+                      Auswählen(f, 0)
+                      Assert.Equal(0, gAnzeige.ErsteDatenzeile)
+                      ' the wheel reaches the form, as under Mono, with the mouse over the table
+                      Cursor.Position = f.picTab.PointToScreen(New Point(50, 50))
+                      Ereignis(f, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, -2 * SystemInformation.MouseWheelScrollDelta))
+                      Assert.True(gAnzeige.ErsteDatenzeile > 0)
+                      Assert.Equal(gAnzeige.ErsteDatenzeile, f.vsbKal.Value)
+                  End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Optionen_Trennlinie_und_Dauer_im_Kalender()
         Ausführen(Sub()
                       Dim f As frmMain = Plan("V1", "V2", "V3", "V4", "V5", "V6")
