@@ -125,7 +125,7 @@ Public Class AbhängigkeitTests
                           Next
                       Next
                       Assert.False(p.IsEmpty)
-                      GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.picKal, {New MouseEventArgs(MouseButtons.Right, 1, p.X, p.Y, 0)})
+                      Ereignis(f.picKal, "OnMouseClick", New MouseEventArgs(MouseButtons.Right, 1, p.X, p.Y, 0))
                       f.ctx3mnu_AbhängigkeitEntfernen.DropDownItems(0).PerformClick()
                       f.ctx3mnu_Element.Close()
                       Assert.Null(gDok(1).Abh)

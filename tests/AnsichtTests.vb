@@ -4,11 +4,6 @@
 ''' </summary>
 Public Class AnsichtTests
 
-    Private Shared Sub Ereignis(c As Control, Methode As String, e As EventArgs)
-        GetType(Control).GetMethod(Methode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
-        Application.DoEvents()
-    End Sub
-
     Private Shared Function Zeilen(Liste() As Integer) As String
         Return String.Join(",", Liste)
     End Function

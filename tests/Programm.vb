@@ -103,11 +103,18 @@ Friend Module Programm
         Return d
     End Function
 
+    ''' <summary>A field of o or of one of its base types, private ones too.</summary>
     Public Function Feld(o As Object, Name As String) As Object
-        Return o.GetType().GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(o)
+        Dim t As Type = o.GetType()
+        Do
+            Dim fi = t.GetField(Name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+            If fi IsNot Nothing Then Return fi.GetValue(o)
+            t = t.BaseType
+        Loop
     End Function
 
-    Private Sub p_Ereignis(c As Control, Methode As String, e As EventArgs)
+    ''' <summary>Raises a control's event through its On... method, as Windows Forms does.</summary>
+    Public Sub Ereignis(c As Control, Methode As String, e As EventArgs)
         GetType(Control).GetMethod(Methode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
         Application.DoEvents()
     End Sub
@@ -115,24 +122,24 @@ Friend Module Programm
     ''' <summary>A click on the table row of the element, as the user selects it.</summary>
     Public Sub Auswählen(f As frmMain, ElementIndex As Integer)
         Dim r As RectangleF = Balken(f)(ElementIndex)
-        p_Ereignis(f.picTab, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 150, CInt(r.Top + r.Height / 2), 0))
+        Ereignis(f.picTab, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 150, CInt(r.Top + r.Height / 2), 0))
     End Sub
 
     ''' <summary>A key pressed in the main window (KeyPreview).</summary>
     Public Sub Taste(f As frmMain, Tasten As Keys)
-        p_Ereignis(f, "OnKeyDown", New KeyEventArgs(Tasten))
+        Ereignis(f, "OnKeyDown", New KeyEventArgs(Tasten))
     End Sub
 
     ''' <summary>
     ''' Presses the left mouse button at (x1, y1), drags to (x2, y2) and lets go, as the user does.
     ''' </summary>
     Public Sub Maus(c As Control, x1 As Single, y1 As Single, x2 As Single, y2 As Single)
-        p_Ereignis(c, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(x1), CInt(y1), 0))
+        Ereignis(c, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(x1), CInt(y1), 0))
         For s As Integer = 1 To 5
             Dim x As Integer = CInt(x1 + (x2 - x1) * s / 5), y As Integer = CInt(y1 + (y2 - y1) * s / 5)
-            p_Ereignis(c, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, x, y, 0))
+            Ereignis(c, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, x, y, 0))
         Next
-        p_Ereignis(c, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(x2), CInt(y2), 0))
+        Ereignis(c, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(x2), CInt(y2), 0))
     End Sub
 
     Public Function Texte() As String
@@ -187,9 +194,9 @@ Friend Class Dialoge
     ''' <summary>An open or save dialog, answered with Pfad.</summary>
     Public Function Datei(Pfad As String) As Dialoge
         Return Bei(Of Form)("DialogForm", Sub(f)
-                                             Dim Owner As Object = p_Feld(f, "owner")
-                                             CType(p_Feld(Owner, "fileNameComboBox"), ComboBox).Text = Pfad
-                                             CType(p_Feld(Owner, "openSaveButton"), Button).PerformClick()
+                                             Dim Owner As Object = Feld(f, "owner")
+                                             CType(Feld(Owner, "fileNameComboBox"), ComboBox).Text = Pfad
+                                             CType(Feld(Owner, "openSaveButton"), Button).PerformClick()
                                          End Sub)
     End Function
 
@@ -214,27 +221,18 @@ Friend Class Dialoge
         If f Is Nothing Then Return
         If mSchritte.Count > 0 AndAlso f.GetType().Name = mSchritte.Peek().Key Then
             Dim s = mSchritte.Dequeue()
-            If f.GetType().Name = "MessageBoxForm" Then Meldungen.Add(CStr(p_Feld(f, "msgbox_text")))
+            If f.GetType().Name = "MessageBoxForm" Then Meldungen.Add(CStr(Feld(f, "msgbox_text")))
             mWarten = 0
             Dim a As Action(Of Form) = s.Value
             f.BeginInvoke(New MethodInvoker(Sub() a(f)))
         Else
             mWarten += 1
             If mWarten > 150 Then
-                Dim t As String = If(f.GetType().Name = "MessageBoxForm", CStr(p_Feld(f, "msgbox_text")), f.Text)
+                Dim t As String = If(f.GetType().Name = "MessageBoxForm", CStr(Feld(f, "msgbox_text")), f.Text)
                 Unerwartet.Add(f.GetType().Name & ": " & t)
                 f.DialogResult = DialogResult.Cancel
                 mWarten = 0
             End If
         End If
     End Sub
-
-    Private Shared Function p_Feld(o As Object, Name As String) As Object
-        Dim t As Type = o.GetType()
-        Do
-            Dim fi = t.GetField(Name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
-            If fi IsNot Nothing Then Return fi.GetValue(o)
-            t = t.BaseType
-        Loop
-    End Function
 End Class
