@@ -96,6 +96,7 @@ Public Class clsAbhängigkeit
                 Case "AA" : D = Anfang
                 Case "EE" : D = Ende
                 Case "AE" : D = Anfang.AddDays(-1)
+                    If Not E.FTage Then D = gDok.DatumNächsterArbeitstag(D, True)
                 Case Else : Continue For
             End Select
             If a.Diff <> 0 Then

@@ -45,10 +45,19 @@ Public Class AbhängigkeitTests
         Assert.Equal(#1/8/2027#, gDok(1).Beginn)
         Assert.Equal(#1/12/2027#, gDok.DatumBis(1))
 
-        ' AE -1T: A starts Tuesday 12, B ends the day before (the holiday), one working day back.
-        Plan(Element("A", #1/12/2027#, 1), Element("B", #1/4/2027#, 1, Abh("AE", 1, -1)))
+        ' AE: A starts Tuesday 12, B ends on the working day before it, Friday 8 (not the holiday);
+        ' with -1T one working day earlier, Thursday 7.
+        Plan(Element("A", #1/12/2027#, 1), Element("B", #1/4/2027#, 1, Abh("AE", 1)))
         Call New clsAbhängigkeit().Abhängigkeiten_testen()
         Assert.Equal(#1/8/2027#, gDok(1).Beginn)
+        Plan(Element("A", #1/12/2027#, 1), Element("B", #1/4/2027#, 1, Abh("AE", 1, -1)))
+        Call New clsAbhängigkeit().Abhängigkeiten_testen()
+        Assert.Equal(#1/7/2027#, gDok(1).Beginn)
+        ' AE on a Monday start: three days end on Friday 18.12.2026, not on Monday 21.
+        Plan(Element("A", #12/21/2026#, 2), Element("B", #12/1/2026#, 3, Abh("AE", 1)))
+        Call New clsAbhängigkeit().Abhängigkeiten_testen()
+        Assert.Equal(#12/16/2026#, gDok(1).Beginn)
+        Assert.Equal(#12/18/2026#, gDok.DatumBis(1))
 
         ' Continuous days: EA +2fT from Tuesday 12 is Thursday 14; a second run changes nothing.
         Plan(Element("A", #1/6/2027#, 3), Element("B", #1/4/2027#, 2, Abh("EA", 1, 2, True)))
