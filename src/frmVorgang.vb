@@ -535,6 +535,8 @@ Public Class frmVorgang
     End Sub
 
     Private Sub frmVorgang_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-
+        ' Under Mono the row for new entries gets no RowsAdded, and the grid makes it anew when its
+        ' BindingContext first comes up; so that is fetched first, then the row's lists are filled.
+        If dgvAbh.BindingContext IsNot Nothing Then p_dgvAbh_RowAdded(dgvAbh.NewRowIndex)
     End Sub
 End Class

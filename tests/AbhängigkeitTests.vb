@@ -142,6 +142,19 @@ Public Class AbhängigkeitTests
     End Sub
 
     <Fact>
+    Public Sub Im_Dialog_gewählte_Abhängigkeit_AE_endet_vor_dem_Montag_des_Vorgängers()
+        Ausführen(Sub()
+                      Dim f As frmMain = Start()
+                      NeuerPlan(f, Temp("abh-dialog"))
+                      VorgangEinfügen(f, "Rohbau", 5, #12/21/2026#)
+                      VorgangEinfügen(f, "Geruest", 3, #12/28/2026#, "AE")
+                      Assert.Equal("AE", gDok(1).Abh(0).Typ)
+                      Assert.Equal(#12/16/2026#, gDok(1).Beginn)
+                      Assert.Equal(#12/18/2026#, gDok.DatumBis(1))
+                  End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Puffer_zählt_Arbeitstage_bis_zum_Nachfolger()
         ' B ends Thursday 7 and D starts Tuesday 12, which ends last: Friday 8 is the one working day between.
         Plan(Element("A", #1/4/2027#, 1), Element("B", #1/5/2027#, 3, Abh("EA", 1)), Element("C", #1/4/2027#, 1),

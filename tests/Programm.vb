@@ -71,14 +71,22 @@ Friend Module Programm
     End Function
 
     ''' <summary>
-    ''' Inserts a task through Vorgang > Einfügen, below the selected element or as the first one.
+    ''' Inserts a task through Vorgang > Einfügen, below the selected element or as the first one;
+    ''' with AbhTyp, a dependency of that type on the last element, picked from the grid's lists.
     ''' </summary>
-    Public Sub VorgangEinfügen(f As frmMain, Text As String, Dauer As Integer, Optional Beginn As Date = Nothing)
+    Public Sub VorgangEinfügen(f As frmMain, Text As String, Dauer As Integer, Optional Beginn As Date = Nothing, Optional AbhTyp As String = Nothing)
         Dim d As New Dialoge()
         d.Bei("frmVorgang", Sub(v As frmVorgang)
                                 v.tbxText.Text = Text
                                 v.tbxDauer.Text = If(Dauer = 0, "", Dauer.ToString)
                                 If Beginn <> Nothing Then v.dtpBeginn.Value = Beginn
+                                For Spalte As Integer = 0 To If(AbhTyp Is Nothing, -1, 1)
+                                    v.dgvAbh.CurrentCell = v.dgvAbh.Rows(0).Cells(Spalte)
+                                    v.dgvAbh.BeginEdit(True)
+                                    Dim c As ComboBox = v.dgvAbh.EditingControl
+                                    c.SelectedIndex = If(Spalte = 0, c.Items.IndexOf(AbhTyp), c.Items.Count - 1)
+                                    v.dgvAbh.EndEdit()
+                                Next
                                 v.btnOK.PerformClick()
                             End Sub)
         If gDok.ElementAnzahl = 0 Then
