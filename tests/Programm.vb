@@ -80,13 +80,15 @@ Friend Module Programm
                                 v.tbxText.Text = Text
                                 v.tbxDauer.Text = If(Dauer = 0, "", Dauer.ToString)
                                 If Beginn <> Nothing Then v.dtpBeginn.Value = Beginn
-                                For Spalte As Integer = 0 To If(AbhTyp Is Nothing, -1, 1)
-                                    v.dgvAbh.CurrentCell = v.dgvAbh.Rows(0).Cells(Spalte)
-                                    v.dgvAbh.BeginEdit(True)
-                                    Dim c As ComboBox = v.dgvAbh.EditingControl
-                                    c.SelectedIndex = If(Spalte = 0, c.Items.IndexOf(AbhTyp), c.Items.Count - 1)
-                                    v.dgvAbh.EndEdit()
-                                Next
+                                If AbhTyp IsNot Nothing Then
+                                    For Spalte As Integer = 0 To 1
+                                        v.dgvAbh.CurrentCell = v.dgvAbh.Rows(0).Cells(Spalte)
+                                        v.dgvAbh.BeginEdit(True)
+                                        Dim c As ComboBox = v.dgvAbh.EditingControl
+                                        c.SelectedIndex = If(Spalte = 0, c.Items.IndexOf(AbhTyp), c.Items.Count - 1)
+                                        v.dgvAbh.EndEdit()
+                                    Next
+                                End If
                                 v.btnOK.PerformClick()
                             End Sub)
         If gDok.ElementAnzahl = 0 Then
