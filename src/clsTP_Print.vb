@@ -357,6 +357,11 @@ Public Class clsTP_Print
                 ' height of 20 leave 685, which holds 34 rows, so 100 elements need 3 vertical
                 ' pages.
                 Dim zeilenProSeite As Integer = Math.Floor(verfuegbareHoehe / Par.KalZeilenhöhe)
+                ' Without a row there is no page, and DruckeSeite would divide by a page count of 0.
+                If mEE_Anzahl = 0 Then
+                    Par.Fehlermeldung = "Keine auszudruckenden Elemente"
+                    Exit Sub
+                End If
                 Par.AnzahlDruckseitenVertikal = Math.Ceiling(mEE_Anzahl / zeilenProSeite)
 
                 'Anzahl horizontale Druckseiten berechnen:

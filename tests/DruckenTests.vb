@@ -48,11 +48,18 @@ Public Class DruckenTests
                                               For Each s As PreviewPageInfo In pc.GetPreviewPageInfo()
                                                   Seiten.Add(New Bitmap(s.Image))
                                               Next
+
+                                              ' a range without a task, printed before the count is renewed: refused
+                                              x.chkTabVonBis.Checked = True
+                                              x.tbxTabVon.Text = "7"
+                                              x.tbxTabBis.Text = "9"
+                                              x.btnDrucken.PerformClick()
                                               x.btnAbbrechen.PerformClick()
-                                          End Sub)
+                                          End Sub).Meldung()
                       f.mnuDrucken.PerformClick()
                       d.Fertig()
 
+                      Assert.EndsWith("Keine auszudruckenden Elemente", d.Meldungen(0))
                       Assert.Equal("1", Hoch)
                       Assert.True(CInt(Quer) > 1, "Seiten nebeneinander: " & Quer)
                       Assert.Equal(CInt(Quer), Seiten.Count)
