@@ -139,9 +139,9 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing always tries to save to the current path and is never cancelled here.
+        ' Closing saves an open plan, and is cancelled when the plan could not be saved.
         gProg1000NurLesenMeldung = False
-        p_DateiSpeichern()
+        If gDok.TerminplanVorhanden AndAlso Not p_DateiSpeichern() Then e.Cancel = True
     End Sub
 
     Private Sub frmMain_Closed(sender As Object, e As EventArgs) Handles Me.Closed
@@ -870,9 +870,9 @@ Public Class frmMain
 
     ''' <summary>
     ''' Returns True when no plan is open or the plan has been reset, and False when the user keeps
-    ''' the current plan. The style values add up: OkCancel (1) plus AbortRetryIgnore (2) equals
-    ''' YesNoCancel (3). That is why the cases test Yes, No and Cancel. Closing the box with the
-    ''' window button returns Cancel.
+    ''' the current plan or it could not be saved. The style values add up: OkCancel (1) plus
+    ''' AbortRetryIgnore (2) equals YesNoCancel (3). That is why the cases test Yes, No and Cancel.
+    ''' Closing the box with the window button returns Cancel.
     ''' </summary>
     Private Function p_TerminplanGeschlossen() As Boolean
         '-- ist Terminplan nicht vorhanden, so True zurückgeben
@@ -884,7 +884,7 @@ Public Class frmMain
         Select Case MsgBox("Soll der aktuelle Terminplan gespeichert werden?", _
                            MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore, gTitel_MsgBox)
             Case MsgBoxResult.Yes
-                p_DateiSpeichern()
+                If Not p_DateiSpeichern() Then Return False
             Case MsgBoxResult.No
                 If p_TerminplanGeschlossen_Achtung_Schliessen() = False Then Return False
             Case MsgBoxResult.Cancel
@@ -906,7 +906,7 @@ gTitel_MsgBox)
     End Function
 
     Private Sub mnuSpeichern_Click(sender As Object, e As EventArgs) Handles mnuSpeichern.Click
-        p_DateiSpeichern()
+        If p_DateiSpeichern() Then p_ProgrammtitelAnzeigen()
     End Sub
 
     Private Sub mnuSpeichernUnter_Click(sender As Object, e As EventArgs) Handles mnuSpeichernUnter.Click
@@ -937,15 +937,18 @@ gTitel_MsgBox)
         Return True
     End Function
 
-    Private Sub p_DateiSpeichern()
-        If Prog1000NurLesen() Then Exit Sub
+    Private Function p_DateiSpeichern() As Boolean
+        If Prog1000NurLesen() Then Return True
+        ' A new plan whose save dialog was cancelled has no path yet: it is saved under a name.
+        If gDok_Dateipfad Is Nothing Then Return p_DateiSpeichernUnter()
 
-        Call p_DateiSpeichern_(gDok_Dateipfad)
-
-    End Sub
+        If p_DateiSpeichern_(gDok_Dateipfad) Then Return True
+        MsgBox("Fehler beim Speichern" & vbCrLf & "Dateiname: " & gDok_Dateipfad, MsgBoxStyle.Critical, gTitel_MsgBox)
+        Return False
+    End Function
 
     Private Function p_DateiSpeichern_(Dateipfad As String) As Boolean
-        ' Without a path, nothing is saved and p_DateiSpeichern gets False, which it ignores.
+        ' Without a path, nothing is saved and False is returned.
         If Dateipfad Is Nothing Then Return False
 
         Dim InhaltDok As String = gDok.Dok_XMLString

@@ -60,6 +60,41 @@ Public Class DateiTests
     End Sub
 
     <Fact>
+    Public Sub Plan_ohne_Pfad_wird_beim_Schliessen_unter_einem_Namen_gespeichert()
+        Ausführen(Sub()
+                      Dim f As frmMain = Start()
+                      ' Datei > Neu with the save dialog cancelled: the plan has no path
+                      Dim Abbrechen As Action(Of Form) = Sub(x) CType(Feld(Feld(x, "owner"), "cancelButton"), Button).PerformClick()
+                      Dim d As New Dialoge()
+                      d.Bei("frmTerminplan", Sub(t As frmTerminplan)
+                                                   t.tbxBez.Text = "Ohne Pfad"
+                                                   t.btnOK.PerformClick()
+                                               End Sub)
+                      d.Bei("DialogForm", Abbrechen)
+                      f.mnuNeu.PerformClick()
+                      d.Fertig()
+                      VorgangEinfügen(f, "A", 2, #1/4/2027#)
+
+                      ' closing the window asks for a name; cancelled, the window and the plan stay
+                      d = New Dialoge().Bei("DialogForm", Abbrechen)
+                      f.Close()
+                      d.Fertig()
+                      Assert.True(f.Visible)
+                      Assert.Equal(1, gDok.ElementAnzahl)
+
+                      ' Datei > Schliessen, save: under the name given
+                      Dim Datei As String = Temp("ohnepfad")
+                      d = New Dialoge().Meldung(DialogResult.Yes).Datei(Datei)
+                      f.mnuSchliessen.PerformClick()
+                      d.Fertig()
+                      Assert.False(gDok.TerminplanVorhanden)
+                      Dim Inhalt As String = Nothing
+                      Assert.True(gReadBRIROTECFile(Datei, Inhalt))
+                      Assert.Contains("Ohne Pfad", Inhalt)
+                  End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Beschädigte_Datei_wird_gemeldet()
         Ausführen(Sub()
                       Dim f As frmMain = Start()
