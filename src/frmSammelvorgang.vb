@@ -126,18 +126,16 @@ Public Class frmSammelvorgang
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
 
         With mElPtr
-            ' The code is trimmed on both sides; the name and chart label only at the end, keeping
-            ' leading spaces.
-            .Code = p_Text_von_Textbox(tbxCode.Text.Trim)
-            .Text = p_Text_von_Textbox(tbxText.Text.TrimEnd)
-
-            ' Code and Text are already written to the element when this check fails. The dialog
-            ' then stays open.
-            If String.IsNullOrWhiteSpace(.Text) Then
+            ' Checked before anything is written to the element. The dialog then stays open.
+            If String.IsNullOrWhiteSpace(tbxText.Text) Then
                 MsgBox("Der Text (Vorgangsname) muss angegeben werden", vbCritical, gTitel_MsgBox)
                 Return
             End If
 
+            ' The code is trimmed on both sides; the name and chart label only at the end, keeping
+            ' leading spaces.
+            .Code = p_Text_von_Textbox(tbxCode.Text.Trim)
+            .Text = p_Text_von_Textbox(tbxText.Text.TrimEnd)
             .Grafiktext = p_Text_von_Textbox(tbxTextInGrafik.Text.TrimEnd)
         End With
 

@@ -222,15 +222,23 @@ Public Class frmVorgang
     ''' Each validation failure exits without closing, so the dialog stays open for correction.
     ''' </summary>
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
+        ' Name and dependencies are checked before anything is written to the element.
+        If String.IsNullOrWhiteSpace(tbxText.Text) Then
+            MsgBox("Der Vorgangsname muss angegeben werden", MsgBoxStyle.Critical, gTitel_MsgBox)
+            Exit Sub
+        End If
+        Dim Abh As clsTP.E_Element.E_Element_Abh() = Nothing
+        Dim ErrTxt As String = Me.p_Abhängigkeiten(mElPtr.ID, Abh)
+        If ErrTxt IsNot Nothing Then
+            MsgBox(ErrTxt, MsgBoxStyle.Critical, "Abhängigkeiten")
+            Exit Sub
+        End If
+
         With mElPtr
             ' Code is trimmed on both sides, the name only at the end. Empty text is stored as
             ' Nothing.
             .Code = p_Text_von_Textbox(tbxCode.Text.Trim)
             .Text = p_Text_von_Textbox(tbxText.Text.TrimEnd())
-            If String.IsNullOrWhiteSpace(.Text) Then
-                MsgBox("Der Vorgangsname muss angegeben werden", MsgBoxStyle.Critical, gTitel_MsgBox)
-                Exit Sub
-            End If
             ' .Date drops any time part of the picker value.
             .Beginn = dtpBeginn.Value.Date
             ' Non-numeric or empty Dauer is stored as 0.
@@ -250,13 +258,6 @@ Public Class frmVorgang
                 .Farbe = Hex(myColorRGB(Me.p_ElementFarbe))
             End If
 
-            ' Abhängigkeiten sammeln
-            Dim Abh As clsTP.E_Element.E_Element_Abh() = Nothing
-            Dim ErrTxt As String = Me.p_Abhängigkeiten(.ID, Abh)
-            If ErrTxt IsNot Nothing Then
-                MsgBox(ErrTxt, MsgBoxStyle.Critical, "Abhängigkeiten")
-                Exit Sub
-            End If
             ' Abh stays Nothing when no row yields a valid dependency.
             .Abh = Abh
         End With

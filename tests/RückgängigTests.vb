@@ -155,6 +155,43 @@ Public Class RückgängigTests
     End Sub
 
     <Fact>
+    Public Sub Abgewiesene_Eingaben_bleiben_nach_Abbrechen_aus_dem_Element()
+        Ausführen(Sub()
+                      Dim f As frmMain = Plan("V1", "S")
+                      ' the task dialog refuses an empty name, then a dependency without element; cancelled
+                      Dim d As Dialoge = New Dialoge().Bei("frmVorgang", Sub(v As frmVorgang)
+                                                                            v.tbxText.Text = ""
+                                                                            v.btnOK.PerformClick()
+                                                                            v.tbxText.Text = "Neu"
+                                                                            v.dgvAbh.CurrentCell = v.dgvAbh.Rows(0).Cells(0)
+                                                                            v.dgvAbh.BeginEdit(True)
+                                                                            Dim c As ComboBox = v.dgvAbh.EditingControl
+                                                                            c.SelectedIndex = c.Items.IndexOf("EA")
+                                                                            v.dgvAbh.EndEdit()
+                                                                            v.btnOK.PerformClick()
+                                                                            v.btnAbbrechen.PerformClick()
+                                                                        End Sub).Meldung().Meldung()
+                      Using v As New frmVorgang
+                          Assert.False(v.Aufruf(gDok(0), clsTP.enumElementTyp.Vorgang))
+                      End Using
+                      d.Fertig()
+                      Assert.EndsWith("Das abhängige Element fehlt", d.Meldungen(1))
+                      Assert.Equal("V1", gDok(0).Text)
+
+                      d = New Dialoge().Bei("frmSammelvorgang", Sub(v As frmSammelvorgang)
+                                                                    v.tbxText.Text = ""
+                                                                    v.btnOK.PerformClick()
+                                                                    v.btnAbbrechen.PerformClick()
+                                                                End Sub).Meldung()
+                      Using v As New frmSammelvorgang
+                          Assert.False(v.Aufruf(gDok(1), clsTP.enumElementTyp.Sammelvorgang))
+                      End Using
+                      d.Fertig()
+                      Assert.Equal("S", gDok(1).Text)
+                  End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Sammelvorgang_mit_Teilvorgängen_wird_nicht_gelöscht()
         Ausführen(Sub()
                       Dim f As frmMain = Plan("S", "T1")
