@@ -397,11 +397,11 @@ Public Class frmMain
         ' hsbKal.Value kann nur zwischen 1 und 738 betragen.
         ' um 365 wird der Wert verändert
 
-        If value = 365 Then Exit Sub
+        If value = 365 AndAlso dtpKalenderStart.Value.Date = indexDatum Then Exit Sub
 
         ' The offset in days is value - 365. Example: value 372 starts the calendar 7 days after
-        ' the anchor, and value 1 starts it 364 days before. Value 365 returns early because
-        ' p_KalenderStart_Setzen resets the bar to 365 after re-anchoring.
+        ' the anchor, and value 1 starts it 364 days before. Value 365 returns early only while the
+        ' calendar already starts at the anchor; scrolled back to 365, it returns to the anchor.
         Dim Datum As Date = DateAdd(DateInterval.Day, value - 365, indexDatum)
         p_KalenderStart_Setzen(Datum, sender)
     End Sub

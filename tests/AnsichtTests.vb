@@ -57,6 +57,12 @@ Public Class AnsichtTests
                       f.ctx1mnu_Element.Close()
                       Assert.True(f.dtpKalenderStart.Value.Date <= gDok(0).Beginn)
 
+                      ' the scrollbar a day on and back again returns to the same start
+                      Dim Anker As Date = gAnzeige.KalenderStart
+                      f.hsbKal.Value = 366
+                      f.hsbKal.Value = 365
+                      Assert.Equal(Anker, gAnzeige.KalenderStart)
+
                       Dim r As RectangleF = Balken(f)(1)
                       Ereignis(f.picKal, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, CInt(r.Left + 2), CInt(r.Top + 2), 0))
                       Assert.Equal("V2   [#2]", f.ToolTip1.GetToolTip(f.picKal))
