@@ -356,12 +356,12 @@ Public Class clsAnzeige
                                             ByVal AnzeigenEinfügenElementDanach As Boolean)
         mExpCol.Use = gDok.TerminplanHatSammelvorgänge
 
+        ' This call can reset Index_ErsteDatenzeile to 0. It must run before the highlight and the
+        ' row loop below read that value.
+        p_KalenderScrollbarAnzeigen(mTab_Zeilenanzahl, gDok.ElementeSichtbarAnzahl)
+
         'Hintergrund für aktuelles Element, außer Headline
         p_Anzeigen_Tabelle_Elemente_AktBalken(g, AktuellesElementIndex)
-
-        ' This call can reset Index_ErsteDatenzeile to 0. It must run before the row loop below
-        ' reads that value.
-        p_KalenderScrollbarAnzeigen(mTab_Zeilenanzahl, gDok.ElementeSichtbarAnzahl)
 
         Dim ElementAnzahl As Integer = gDok.ElementAnzahl
         Dim nZ As Integer = 0  'Anzahl Datenzeilen
@@ -711,6 +711,7 @@ Public Class clsAnzeige
                 Dim Y As Integer = yIx * mTab_Zeilenhöhe
                 Dim w As Integer = g.VisibleClipBounds.Width
                 g.DrawLine(pB, 0, Y, w - 1, Y)
+                pB.Dispose()
             End If
         End If
     End Sub
@@ -980,6 +981,7 @@ Public Class clsAnzeige
                     pts(2) = New PointF(px, py + pDy)
                     pts(3) = New PointF(px - pDx / 2.0F, py + pDy / 2.0F)
                     g.FillPolygon(b, pts)
+                    If b IsNot brush_Meilenstein Then b.Dispose()
 
                     'Bereich merken (Klick)
                     _KalBlk_Rect(_KalBlk_Anz) = New RectangleF(px - pDx / 2.0F, py, pDx, pDy)
@@ -1049,6 +1051,8 @@ Public Class clsAnzeige
 
                             g.FillRectangle(B2, bX, bY, bW, bH)
                         End If
+                        ' Only the brush made for the element's own colour is disposed.
+                        If B2 IsNot brush_Vorgang Then B2.Dispose()
                         If gOption_DauerImKalenderAnzeigen Then
                             'Balken mit Dauer
                             Dim sD As String = E.Dauer.ToString
@@ -1213,6 +1217,7 @@ Public Class clsAnzeige
                 X0 = X0 + PixProTag
                 D0 = DateAdd(DateInterval.Day, 1, D0)
             Next i
+            P.Dispose()
 
             'letzte Zelle
             g.FillRectangle(E_brush, X0, y, d2, h)
