@@ -458,15 +458,15 @@ Public Class frmVorgang
                 If AbhTypText Is Nothing Then Exit Sub
                 DGVC = dgvAbh.Rows(e.RowIndex).Cells(1)
                 If DGVC.Value IsNot Nothing Then Exit Sub
-                ' Entries ending in a tab plus "   ***" are never chosen. The entry just before a
-                ' marker is used. An empty list, or any error here, leaves the cell unchanged.
+                ' Entries ending in a tab plus "   ***" are never chosen. The entry just before the
+                ' first marker is used. An empty list, or any error here, leaves the cell unchanged.
                 For I1 As Integer = 0 To mCombox_ListeElemente.Length - 1 Step 1
                     If mCombox_ListeElemente(I1).EndsWith(vbTab & "   ***") Then
                         ' Es soll kein "***" sondern nur Vorgänge und Meilensteine angezeigt werden
                         If I1 > 0 Then
                             DGVC.Value = DGVC.Items(I1 - 1)
                         End If
-
+                        Exit For
                     End If
                 Next
             Catch ex As Exception
@@ -477,14 +477,15 @@ Public Class frmVorgang
 
     ''' <summary> Farbauswahl </summary>
     Private Sub btnColorWahl_Click(sender As Object, e As EventArgs) Handles btnColorWahl.Click
-        Dim CuDi As New ColorDialog()
-        CuDi.CustomColors = p_AlleElementFarben_CustomColors_BGR()
+        Using CuDi As New ColorDialog()
+            CuDi.CustomColors = p_AlleElementFarben_CustomColors_BGR()
 
-        CuDi.Color = p_ElementFarbe
-        If CuDi.ShowDialog = DialogResult.OK Then
-            p_ElementFarbe = CuDi.Color
-            rbtnColor.Checked = True
-        End If
+            CuDi.Color = p_ElementFarbe
+            If CuDi.ShowDialog = DialogResult.OK Then
+                p_ElementFarbe = CuDi.Color
+                rbtnColor.Checked = True
+            End If
+        End Using
     End Sub
     ''' <summary> Alle in Doc vorkommenden Farben des Types "&HBBGGRR"
     ''' können im Farbdialog vor CTRL-C als CustomColor verwendet werden </summary>
