@@ -838,7 +838,7 @@ Public Class clsTP_Print
     Private Sub p_Drucke_Formular(g As Graphics)
 
         'Ausschluss sicherstellen
-        g.Clip = New Region(New RectangleF(mPage_Location, mPage_Size))
+        g.SetClip(New RectangleF(mPage_Location, mPage_Size))
 
         Dim ob As Single = mPage_Location.Y + mPage_TitleTop
         Dim un As Single = mPage_Location.Y + mPage_Size.Height - mPage_TitleBottom
@@ -851,7 +851,7 @@ Public Class clsTP_Print
         g.ResetClip()
         g.DrawRectangle(mPenB, mPage_Location.X, mPage_Location.Y, mPage_Size.Width, mPage_Size.Height)
 
-        g.Clip = New Region(New RectangleF(mPage_Location, mPage_Size))
+        g.SetClip(New RectangleF(mPage_Location, mPage_Size))
 
 
         'Oberer Titel
@@ -984,7 +984,7 @@ Public Class clsTP_Print
         If mPage_HNr > 1 Then Exit Sub
 
         'Ausschluss sicherstellen
-        g.Clip = New Region(New RectangleF(mTabKopf_Location, mTabKopf_Size))
+        g.SetClip(New RectangleF(mTabKopf_Location, mTabKopf_Size))
         ' In the two-row header, text starts half a row down.
         Dim yPos As Single = mTabKopf_Location.Y + Par.KalZeilenhöhe * 0.5
         yPos = yPos + Par.KalZeilenY0zus
@@ -1061,7 +1061,7 @@ Public Class clsTP_Print
         If size1 < size0.Height Then size0.Height = size1
 
         'Ausschluss sicherstellen
-        g.Clip = New Region(New RectangleF(mTab_Location, size0))
+        g.SetClip(New RectangleF(mTab_Location, size0))
 
         Dim dxN As Single = 0
         Dim dyN As Single = 0
@@ -1333,7 +1333,7 @@ Public Class clsTP_Print
         If size1 < size0.Width Then size0.Width = size1
 
         'Ausschluss sicherstellen
-        g.Clip = New Region(New RectangleF(mKalKopf_Location, size0))
+        g.SetClip(New RectangleF(mKalKopf_Location, size0))
 
         ' The header shifts only sideways.
         Dim dxN As Single = -mKal_DeltaX
@@ -1531,7 +1531,7 @@ Public Class clsTP_Print
         If sizeH < size0.Width Then size0.Width = sizeH
 
         'Ausschluss sicherstellen
-        g.Clip = New Region(New RectangleF(mKal_Location, size0))
+        g.SetClip(New RectangleF(mKal_Location, size0))
 
         ' Verschiebung
         '-----------------------------
@@ -1699,6 +1699,7 @@ Public Class clsTP_Print
                               New PointF(deltax - h, yy + w / 2.0)}
 
                 g.FillPolygon(brushMS, MSPt)
+                If brushMS IsNot mBrushMeilenstein Then brushMS.Dispose()
             Else
                 x00 = mKal_Location.X + (datV - datum).Days * tagBre
                 ' The end date counts as a whole day, so a one-day task is one day wide.
@@ -1751,6 +1752,8 @@ Public Class clsTP_Print
                 Else
                     g.FillRectangle(brushE, x00, yy, x11 - x00, w)
                 End If
+                ' Only the brush made for the element's own colour is disposed.
+                If brushE IsNot mBrushVorgang AndAlso brushE IsNot mBrushSammelvorgang Then brushE.Dispose()
             End If
 
             If Not Par.Verweispfeile_nicht_drucken Then

@@ -304,6 +304,7 @@ Partial Public Class clsTP_ReferTo
                     End If
                     '
                     g.DrawPath(P_Pen, myPath)
+                    myPath.Dispose()
                     '
                     '
                     ' Pfeilspitze zeichnen
@@ -411,6 +412,7 @@ Partial Public Class clsTP_ReferTo
                     End If
                     '
                     g.DrawPath(P_Pen, myPath)
+                    myPath.Dispose()
                     '
                     ' Pfeilspitze zeichnen
                     '
@@ -526,6 +528,7 @@ Partial Public Class clsTP_ReferTo
                         myPath.AddLine(ox2 + PuffergrösseV, ty, tx, ty)
                     End If
                     g.DrawPath(P_Pen, myPath)
+                    myPath.Dispose()
                     '
                     ' Pfeilspitze zeichnen
                     '
@@ -599,6 +602,7 @@ Partial Public Class clsTP_ReferTo
                         myPath.AddLine(oy - PuffergrösseV, ty, tx, ty)
                     End If
                     g.DrawPath(P_Pen, myPath)
+                    myPath.Dispose()
                     '
                     ' Pfeilspitze zeichnen
                     '

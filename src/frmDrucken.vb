@@ -140,6 +140,8 @@ Public Class frmDrucken
         Catch ex As Exception
             '
         Finally
+            ' A setup that failed midway must not leave the change handlers switched off.
+            Me.mAmAnzeigen = False
             'Wartezeiger
             Call Use_WaitCursor(False)
             Windows.Forms.Application.DoEvents()
@@ -865,17 +867,18 @@ Public Class frmDrucken
         Try
             '
             'Ein Dokument erzeugen
-            Dim pd As New PrintDocument
-            '
-            'Drucker initialisieren
-            If Not pd_Initialize(pd) Then
-                Return "Der Druck konnte nicht initialisiert werden" & vbNewLine & vbNewLine &
-                        "Möglicher Fehler:" & vbNewLine & PrintTP.Par.Fehlermeldung
-            End If
-            '
-            'Drucken
-            AddHandler pd.PrintPage, AddressOf pd_PrintPage
-            pd.Print()
+            Using pd As New PrintDocument
+                '
+                'Drucker initialisieren
+                If Not pd_Initialize(pd) Then
+                    Return "Der Druck konnte nicht initialisiert werden" & vbNewLine & vbNewLine &
+                            "Möglicher Fehler:" & vbNewLine & PrintTP.Par.Fehlermeldung
+                End If
+                '
+                'Drucken
+                AddHandler pd.PrintPage, AddressOf pd_PrintPage
+                pd.Print()
+            End Using
             Return Nothing
         Catch ex As Exception
             Return "Fehler beim Drucken"
