@@ -17,29 +17,28 @@ Module modKompilierungsdatum
             ' header or any error.
             If Not IO.File.Exists(PE_Filename) Then Return Nothing
 
-            ' Offset 60 holds the file offset of the PE signature, not a time.
-            Const c_PE_TimeStamp As Int32 = 60
+            ' Offset 60 holds the file offset of the PE signature.
+            Const c_PE_HeaderOffset As Int32 = 60
             Const c_PE_Header As String = "PE" & vbNullChar & vbNullChar
 
             Using bin As New IO.BinaryReader(IO.File.OpenRead(PE_Filename))
-                bin.BaseStream.Seek(c_PE_TimeStamp, SeekOrigin.Begin)
-                Dim secondsSince1970 As Int32 = bin.ReadInt32()
+                bin.BaseStream.Seek(c_PE_HeaderOffset, SeekOrigin.Begin)
+                Dim PE_HeaderPosition As Int32 = bin.ReadInt32()
 
-                bin.BaseStream.Seek(secondsSince1970, SeekOrigin.Begin)
+                bin.BaseStream.Seek(PE_HeaderPosition, SeekOrigin.Begin)
 
-                Dim headerBytes As Char() = bin.ReadChars(c_PE_Header.Length)
-                Dim PE_Header_OK As String = New String(headerBytes)
-                If Not String.Equals(PE_Header_OK, c_PE_Header) Then Return Nothing
+                Dim PE_Header As New String(bin.ReadChars(c_PE_Header.Length))
+                If Not String.Equals(PE_Header, c_PE_Header) Then Return Nothing
                 ' +8 skips the 4-byte signature, Machine (2) and NumberOfSections (2), reaching
                 ' TimeDateStamp, in seconds since 1970 UTC.
-                bin.BaseStream.Seek(secondsSince1970 + 8, SeekOrigin.Begin)
+                bin.BaseStream.Seek(PE_HeaderPosition + 8, SeekOrigin.Begin)
 
                 Dim linkTimeStamp As Int32 = bin.ReadInt32()
-                Dim kompilSecondsSine1970 As New DateTime(1970, 1, 1)
-                kompilSecondsSine1970 = kompilSecondsSine1970.AddSeconds(linkTimeStamp)
+                Dim Kompilierungsdatum As New DateTime(1970, 1, 1)
+                Kompilierungsdatum = Kompilierungsdatum.AddSeconds(linkTimeStamp)
                 ' The date has Kind Unspecified, which ToLocalTime treats as UTC.
-                kompilSecondsSine1970 = kompilSecondsSine1970.ToLocalTime
-                Return kompilSecondsSine1970
+                Kompilierungsdatum = Kompilierungsdatum.ToLocalTime
+                Return Kompilierungsdatum
             End Using
 
         Catch ex As Exception
