@@ -1,4 +1,4 @@
-Partial Public Class clsTP_ReferTo
+Public Class clsTP_ReferTo
 
     ''' <summary>
     ''' One hit box around an arrow endpoint, in pixels; x2 and y2 are exclusive. E_ix is the
@@ -126,19 +126,19 @@ Partial Public Class clsTP_ReferTo
         '
         ' E_ix      Index des Elements
         '
-        Dim [mE] As clsTP.E_Element
+        Dim E As clsTP.E_Element
         Dim XYanz As Integer
         Dim AbhTyp As String
         Dim E_abhIX As Integer
         '
-        [mE] = gDok.Element(E_ix)
-        If [mE] Is Nothing Then Exit Sub
-        If [mE].Abh Is Nothing Then Exit Sub
+        E = gDok.Element(E_ix)
+        If E Is Nothing Then Exit Sub
+        If E.Abh Is Nothing Then Exit Sub
         '
-        XYanz = [mE].Abh.Length
+        XYanz = E.Abh.Length
         For i = 0 To XYanz - 1
-            AbhTyp = [mE].Abh(i).Typ
-            E_abhIX = gDok.ElementIndex([mE].Abh(i).E_ID)
+            AbhTyp = E.Abh(i).Typ
+            E_abhIX = gDok.ElementIndex(E.Abh(i).E_ID)
             ' A negative index means the referenced ID has no element, so that dependency is
             ' skipped.
             If E_abhIX >= 0 Then
@@ -264,10 +264,9 @@ Partial Public Class clsTP_ReferTo
                     '
                     ox = Px - PuffergrösseV * 4
                     ox2 = tx - PuffergrösseV * 4
-                    ' Despite its name, oy is an x coordinate: the vertical leg runs 4 radii left
-                    ' of whichever start lies further left, so it clears both bars.
-                    oy = ox
-                    If ox2 < oy Then oy = ox2
+                    ' The vertical leg runs 4 radii left of whichever start lies further left, so it
+                    ' clears both bars.
+                    If ox2 < ox Then ox = ox2
                     '
                     Dim myPath As New System.Drawing.Drawing2D.GraphicsPath
                     '
@@ -281,11 +280,11 @@ Partial Public Class clsTP_ReferTo
                         '				          																|               |------  
                         '				                                                            ---------
                         '
-                        myPath.AddLine(Px, Py, oy + PuffergrösseV, Py)
-                        myPath.AddArc(oy, Py - PuffergrösseH, PuffergrösseH, PuffergrösseH, 90, 90)
-                        myPath.AddLine(oy, Py - PuffergrösseV, oy, ty + PuffergrösseV)
-                        myPath.AddArc(oy, ty, PuffergrösseH, PuffergrösseH, 180, 90)
-                        myPath.AddLine(oy + PuffergrösseV, ty, tx, ty)
+                        myPath.AddLine(Px, Py, ox + PuffergrösseV, Py)
+                        myPath.AddArc(ox, Py - PuffergrösseH, PuffergrösseH, PuffergrösseH, 90, 90)
+                        myPath.AddLine(ox, Py - PuffergrösseV, ox, ty + PuffergrösseV)
+                        myPath.AddArc(ox, ty, PuffergrösseH, PuffergrösseH, 180, 90)
+                        myPath.AddLine(ox + PuffergrösseV, ty, tx, ty)
                     Else
                         '
                         '      -------------------------------------------------            
@@ -296,11 +295,11 @@ Partial Public Class clsTP_ReferTo
                         '				          																            |------  
                         '				                                                            ---------
                         '
-                        myPath.AddLine(Px, Py, oy + PuffergrösseV, Py)
-                        myPath.AddArc(oy, Py, PuffergrösseH, PuffergrösseH, 270, -90)
-                        myPath.AddLine(oy, Py + PuffergrösseV, oy, ty - PuffergrösseV)
-                        myPath.AddArc(oy, ty - PuffergrösseH, PuffergrösseH, PuffergrösseH, 180, -90)
-                        myPath.AddLine(oy + PuffergrösseV, ty, tx, ty)
+                        myPath.AddLine(Px, Py, ox + PuffergrösseV, Py)
+                        myPath.AddArc(ox, Py, PuffergrösseH, PuffergrösseH, 270, -90)
+                        myPath.AddLine(ox, Py + PuffergrösseV, ox, ty - PuffergrösseV)
+                        myPath.AddArc(ox, ty - PuffergrösseH, PuffergrösseH, PuffergrösseH, 180, -90)
+                        myPath.AddLine(ox + PuffergrösseV, ty, tx, ty)
                     End If
                     '
                     g.DrawPath(P_Pen, myPath)
@@ -560,13 +559,9 @@ Partial Public Class clsTP_ReferTo
                     ox = Px + PuffergrösseV * 4
                     ox2 = tx + PuffergrösseV * 4
                     '
-                    If ox > ox2 Then
-                        ' The vertical leg takes the larger of the two x offsets, so it lies right
-                        ' of both end points.
-                        oy = ox
-                    Else
-                        oy = ox2
-                    End If
+                    ' The vertical leg takes the larger of the two x offsets, so it lies right of
+                    ' both end points.
+                    If ox2 > ox Then ox = ox2
                     '
                     Dim myPath As New System.Drawing.Drawing2D.GraphicsPath
                     '
@@ -580,11 +575,11 @@ Partial Public Class clsTP_ReferTo
                         '				          																|               |------  
                         '				                                                            ---------
                         '
-                        myPath.AddLine(Px, Py, oy - PuffergrösseV, Py)
-                        myPath.AddArc(oy - PuffergrösseH, Py - PuffergrösseH, PuffergrösseH, PuffergrösseH, 90, -90)
-                        myPath.AddLine(oy, Py - PuffergrösseV, oy, ty + PuffergrösseV)
-                        myPath.AddArc(oy - PuffergrösseH, ty, PuffergrösseH, PuffergrösseH, 0, -90)
-                        myPath.AddLine(oy - PuffergrösseV, ty, tx, ty)
+                        myPath.AddLine(Px, Py, ox - PuffergrösseV, Py)
+                        myPath.AddArc(ox - PuffergrösseH, Py - PuffergrösseH, PuffergrösseH, PuffergrösseH, 90, -90)
+                        myPath.AddLine(ox, Py - PuffergrösseV, ox, ty + PuffergrösseV)
+                        myPath.AddArc(ox - PuffergrösseH, ty, PuffergrösseH, PuffergrösseH, 0, -90)
+                        myPath.AddLine(ox - PuffergrösseV, ty, tx, ty)
                     Else
                         '
                         '      -------------------------------------------------            
@@ -595,11 +590,11 @@ Partial Public Class clsTP_ReferTo
                         '				          																          |
                         '				        															  ------ ---------
                         '
-                        myPath.AddLine(Px, Py, oy - PuffergrösseV, Py)
-                        myPath.AddArc(oy - PuffergrösseH, Py, PuffergrösseH, PuffergrösseH, -90, 90)
-                        myPath.AddLine(oy, Py + PuffergrösseV, oy, ty - PuffergrösseV)
-                        myPath.AddArc(oy - PuffergrösseH, ty - PuffergrösseH, PuffergrösseH, PuffergrösseH, 0, 90)
-                        myPath.AddLine(oy - PuffergrösseV, ty, tx, ty)
+                        myPath.AddLine(Px, Py, ox - PuffergrösseV, Py)
+                        myPath.AddArc(ox - PuffergrösseH, Py, PuffergrösseH, PuffergrösseH, -90, 90)
+                        myPath.AddLine(ox, Py + PuffergrösseV, ox, ty - PuffergrösseV)
+                        myPath.AddArc(ox - PuffergrösseH, ty - PuffergrösseH, PuffergrösseH, PuffergrösseH, 0, 90)
+                        myPath.AddLine(ox - PuffergrösseV, ty, tx, ty)
                     End If
                     g.DrawPath(P_Pen, myPath)
                     myPath.Dispose()
@@ -737,41 +732,41 @@ Partial Public Class clsTP_ReferTo
             Return Nothing
         End If
         '
-        Dim mTxt As String = Nothing
-        Dim [mE] As clsTP.E_Element
-        Dim mEanz As Integer
+        Dim Txt As String = Nothing
+        Dim E As clsTP.E_Element
+        Dim Anzahl As Integer
         '
         Dim XYanz As Integer
         Dim AbhTyp As String
         Dim E_abhIX As Integer
         Dim z As String
         '
-        mEanz = gDok.ElementAnzahl
+        Anzahl = gDok.ElementAnzahl
         '
-        For E_ix = 0 To mEanz - 1
-            [mE] = gDok.Element(E_ix)
-            If [mE].Abh Is Nothing = False Then
-                XYanz = [mE].Abh.Length
+        For E_ix = 0 To Anzahl - 1
+            E = gDok.Element(E_ix)
+            If E.Abh Is Nothing = False Then
+                XYanz = E.Abh.Length
                 For i = 0 To XYanz - 1
-                    AbhTyp = [mE].Abh(i).Typ
-                    E_abhIX = gDok.ElementIndex([mE].Abh(i).E_ID)
+                    AbhTyp = E.Abh(i).Typ
+                    E_abhIX = gDok.ElementIndex(E.Abh(i).E_ID)
                     If E_abhIX >= 0 Then
                         If p_MausÜberEndpunkte(x, y, E_ix, E_abhIX) = True Then
                             ' Each line is "element index, Tab, type, Tab, dependency index", and
                             ' lines are joined with vbNewLine. The result stays Nothing if no pair
                             ' matches.
                             z = E_ix.ToString & vbTab & AbhTyp & vbTab & E_abhIX.ToString
-                            If mTxt Is Nothing Then
-                                mTxt = z
+                            If Txt Is Nothing Then
+                                Txt = z
                             Else
-                                mTxt &= vbNewLine & z
+                                Txt &= vbNewLine & z
                             End If
                         End If
                     End If
                 Next
             End If
         Next
-        Return mTxt
+        Return Txt
     End Function
 
     ''' <summary>
