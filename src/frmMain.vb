@@ -40,17 +40,13 @@ Public Class frmMain
         p_Ini_Windows7()
 
         panTools.Width = 10
-        With panKalender
-            With Me
-                ' b is the gap between panTools plus one pixel and panKalender. Any nonzero gap,
-                ' positive or negative, is closed while the right edge stays fixed. Example: Left
-                ' 31 and tools width 10 give b = 20, so Left becomes 11 and Width grows by 20.
-                Dim b As Integer = .panKalender.Left - (.panTools.Width + 1)
-                If b Then
-                    .panKalender.Left -= b : .panKalender.Width += b
-                End If
-            End With
-        End With
+        ' b is the gap between panTools plus one pixel and panKalender. Any nonzero gap, positive
+        ' or negative, is closed while the right edge stays fixed. Example: Left 31 and tools width
+        ' 10 give b = 20, so Left becomes 11 and Width grows by 20.
+        Dim b As Integer = panKalender.Left - (panTools.Width + 1)
+        If b Then
+            panKalender.Left -= b : panKalender.Width += b
+        End If
 
         ' Must exist before the reset below, which lays out the table through gAnzeige. The Resize
         ' handlers check for Nothing because InitializeComponent resizes the boxes before this
@@ -379,7 +375,7 @@ Public Class frmMain
 
     Private Sub dtpKalenderStart_ValueChanged(sender As Object, e As EventArgs) Handles dtpKalenderStart.ValueChanged
         If _Function_MouseWheel_Ctrl_ Then Exit Sub
-        Dim value As Date = CType(CType(sender, DateTimePicker).Value, Date)
+        Dim value As Date = CType(sender, DateTimePicker).Value
 
         p_KalenderStart_Setzen(value, sender)
     End Sub
@@ -870,9 +866,8 @@ Public Class frmMain
 
     ''' <summary>
     ''' Returns True when no plan is open or the plan has been reset, and False when the user keeps
-    ''' the current plan or it could not be saved. The style values add up: OkCancel (1) plus
-    ''' AbortRetryIgnore (2) equals YesNoCancel (3). That is why the cases test Yes, No and Cancel.
-    ''' Closing the box with the window button returns Cancel.
+    ''' the current plan or it could not be saved. Closing the box with the window button returns
+    ''' Cancel.
     ''' </summary>
     Private Function p_TerminplanGeschlossen() As Boolean
         '-- ist Terminplan nicht vorhanden, so True zurückgeben
@@ -882,7 +877,7 @@ Public Class frmMain
 
         '-- abklären ob Terminplan gespeichert werden soll
         Select Case MsgBox("Soll der aktuelle Terminplan gespeichert werden?", _
-                           MsgBoxStyle.Question + MsgBoxStyle.OkCancel + MsgBoxStyle.AbortRetryIgnore, gTitel_MsgBox)
+                           MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, gTitel_MsgBox)
             Case MsgBoxResult.Yes
                 If Not p_DateiSpeichern() Then Return False
             Case MsgBoxResult.No
@@ -1328,7 +1323,7 @@ gTitel_MsgBox)
     End Sub
 
     Private Sub p_MehrereVorgängeEinfügen(ElementIndex As Integer, Danach As Boolean)
-        Dim ElementTyp As Integer
+        Dim Listentyp As Integer
         Dim ok As Boolean
         Dim CodeTextDauerNr() As String = Nothing
         Dim eaAbh As Boolean = False    ' E->A-Abhängigkeit einfügen
@@ -1337,7 +1332,7 @@ gTitel_MsgBox)
         Try
             p_ElementEinfügen_OrtAnzeigen(ElementIndex, Danach)
             Using f As New frmMVorgängeEinfügen
-                ok = f.Aufruf(ElementTyp, CodeTextDauerNr, eaAbh, Dat, Me)
+                ok = f.Aufruf(Listentyp, CodeTextDauerNr, eaAbh, Dat, Me)
             End Using
         Catch ex As Exception
 
@@ -1377,12 +1372,12 @@ gTitel_MsgBox)
                 Dim ElemText As String = Nothing
                 Dim ElemDauer As Integer = Nothing
                 Try
-                    ' ElementTyp, set by the dialog, selects the field layout of a tab-separated
+                    ' Listentyp, set by the dialog, selects the field layout of a tab-separated
                     ' line. 0 is text. 1 is text and duration. 2 is code and text. 3 is code, text
                     ' and duration. Without a duration field the duration is 1. If a conversion
                     ' fails or fields are missing, the fields read so far are kept and the line is
                     ' still inserted. ElemDauer then stays 0.
-                    Select Case ElementTyp
+                    Select Case Listentyp
                         Case 0
                             ElemText = v(0)
                             ElemDauer = 1
@@ -1840,24 +1835,24 @@ gTitel_MsgBox)
                 Dim Url As String = "http://" & Join(p, "/")
                 s = Client.DownloadString(Url)
             End Using
-            For Each a_ As String In Split(s, vbCrLf)
-                If String.IsNullOrWhiteSpace(a_) Then Continue For
-                Dim b_ As String = a_.Trim
+            For Each Zeile As String In Split(s, vbCrLf)
+                If String.IsNullOrWhiteSpace(Zeile) Then Continue For
+                Dim Eintrag As String = Zeile.Trim
                 ' The first trimmed line starting with "Version=" is used, and the 8 characters of
                 ' that prefix are cut off. It is compared as plain text with the four-part
                 ' assembly version. Errors, or no such line, lead to the final message.
-                If b_.StartsWith("Version=") Then
-                    Dim c_ As String = b_.Substring(8)
+                If Eintrag.StartsWith("Version=") Then
+                    Dim VersionAktuell As String = Eintrag.Substring(8)
                     Dim v As String = My.Application.Info.Version.ToString
 
                     Dim t As String
-                    If v = c_ Then
+                    If v = VersionAktuell Then
                         t = "Sie arbeiten mit der aktuellsten Version."
                     Else
                         t = String.Format("Die installierte Version ist {0}" & vbCrLf & vbCrLf &
                                           "Die aktuelle Version ist {1}" & vbCrLf &
                                           "Installieren Sie die aktuelle Version unter" &
-                                          " www.valdalor.example/support", v, c_)
+                                          " www.valdalor.example/support", v, VersionAktuell)
                     End If
                     MsgBox(t, MsgBoxStyle.Information, gTitel_MsgBox)
                     Exit Sub
@@ -2081,7 +2076,7 @@ gTitel_MsgBox)
     ''' <summary>
     ''' Appends one dependency of type AbhTyp, with Diff 0, to element ixElement, pointing to the ID
     ''' of element ixElementVon. An unset list becomes one entry. Duplicates are not checked here;
-    ''' p_Abh_durch_Gummilinie checks before calling.
+    ''' p_Abhängigkeit_durch_Gummilinie checks before calling.
     ''' </summary>
     Private Function p_Abh_Hinzufügen(ixElement As Integer, ixElementVon As Integer, AbhTyp As String) As Boolean
         Dim e As clsTP.E_Element = gDok.Element(ixElement)
@@ -2262,8 +2257,8 @@ gTitel_MsgBox)
         p_GoBack_add(Aktion & ":  " & Text, 1, ElementIndex, 1, Element)
     End Sub
 
-    Private Sub GoBack_Elem_verschoben(Aktion As String, Text As String, ElementIndex As Integer, AnzahlTage As Integer)
-        p_GoBack_add(Aktion & ":  " & Text, 4, ElementIndex, AnzahlTage, Nothing)
+    Private Sub GoBack_Elem_verschoben(Aktion As String, Text As String, ElementIndex As Integer, Richtung As Integer)
+        p_GoBack_add(Aktion & ":  " & Text, 4, ElementIndex, Richtung, Nothing)
     End Sub
 
     Private Sub GoBack_GoBack()
