@@ -1608,9 +1608,9 @@ Public Class clsTP_Print
         '-----------------------------------
         datCur = datum
         Dim bolDraw As Boolean
-        ' When the second header row is 0 or KW, lines are drawn on Mondays, or on every day when
+        ' When the second header row is Tag or KW, lines are drawn on Mondays, or on every day when
         ' ftSO is set. Otherwise they are drawn at the start of each month.
-        Dim bolWO As Boolean = Par.KalKopf_Zeile2 = 0 Or Par.KalKopf_Zeile2 = enumTerminKopfZeile2_UT.KW
+        Dim bolWO As Boolean = Par.KalKopf_Zeile2 = enumTerminKopfZeile2_UT.Tag Or Par.KalKopf_Zeile2 = enumTerminKopfZeile2_UT.KW
 
         y0 = mKal_Location.Y                'Unten durchziehend
         y1 = y0 + hoeheY
@@ -1737,7 +1737,7 @@ Public Class clsTP_Print
                     If gDok(iE).Verbergen Then
                         yR = yy + (w - h) / 2.0
                     Else
-                        yR = yy : yR = yR + delta2 / 2
+                        yR = yy + delta2 / 2
                     End If
 
                     g.FillRectangle(brushE, x00, yR, (x11 - x00), h)

@@ -67,17 +67,13 @@ Public Class frmDrucken
             End Get
         End Property
     End Class
-    ''' <summary>
-    ''' These values must equal the Typ values in KalenderkopfSkalierungen, since the stored
-    ''' Skalierung is compared against them.
-    ''' </summary>
-    Private KALENDERSKALIERUNG_BREIT = 0
-    Private KALENDERSKALIERUNG_MITTEL = 1
-    Private KALENDERSKALIERUNG_SCHMAL = 2
+    Private Const KALENDERSKALIERUNG_BREIT As Integer = 0
+    Private Const KALENDERSKALIERUNG_MITTEL As Integer = 1
+    Private Const KALENDERSKALIERUNG_SCHMAL As Integer = 2
     Private KalenderkopfSkalierungen() As KalenderSkalierung = {
-        New KalenderSkalierung With {.Typ = 0, .DN = "breit"},
-        New KalenderSkalierung With {.Typ = 1, .DN = "mittel"},
-        New KalenderSkalierung With {.Typ = 2, .DN = "schmal"}
+        New KalenderSkalierung With {.Typ = KALENDERSKALIERUNG_BREIT, .DN = "breit"},
+        New KalenderSkalierung With {.Typ = KALENDERSKALIERUNG_MITTEL, .DN = "mittel"},
+        New KalenderSkalierung With {.Typ = KALENDERSKALIERUNG_SCHMAL, .DN = "schmal"}
     }
     '
     'Drucker
@@ -193,7 +189,7 @@ Public Class frmDrucken
             .Items.Clear()
             .Items.Add("Hochformat")
             .Items.Add("Querformat")
-            .SelectedIndex = 1
+            .SelectedIndex = DRUCKER_QUERFORMAT
         End With
         '
         'Kalenderkopf
@@ -299,7 +295,7 @@ Public Class frmDrucken
             Elemente = gDok.ListeElementeSichtbar
         End If
         '
-        mAnzahlElemente = CInt(If(Elemente IsNot Nothing, Elemente.Length, 0))
+        mAnzahlElemente = If(Elemente IsNot Nothing, Elemente.Length, 0)
         lblAnzVorgänge.Text = mAnzahlElemente.ToString
         '
         'Teilbereich definiert
@@ -381,9 +377,8 @@ Public Class frmDrucken
     End Sub
 
     Private Sub cbxHQFormat_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxHQFormat.SelectedIndexChanged
-        ' Index 1 is "Querformat", as added in p_Anzeigen_Standardwerte, and this matches
-        ' DRUCKER_QUERFORMAT.
-        Me.mDruckerQuerformat = (Me.cbxHQFormat.SelectedIndex = 1)
+        ' The list order is the one added in p_Anzeigen_Standardwerte.
+        Me.mDruckerQuerformat = (Me.cbxHQFormat.SelectedIndex = DRUCKER_QUERFORMAT)
         '
         If Not Me.mAmAnzeigen Then
             'Druckseitengrösse
@@ -414,7 +409,7 @@ Public Class frmDrucken
             With CType(Me.cbxKalenderKopf.SelectedItem, Kalenderkopf)
                 ' Any second row other than KALENDERKOPF_2_TAG has no day subdivision. The option
                 ' panel is then disabled and reset to automatic.
-                If .K2 <> 0 Then TageseinteilungAktiv = False
+                If .K2 <> KALENDERKOPF_2_TAG Then TageseinteilungAktiv = False
             End With
         End If
         '
@@ -496,14 +491,14 @@ Public Class frmDrucken
             'Papierformat
             Me.mDruckerPapierformat = Nothing
             Me.cbxHQFormat.SelectedIndex = DRUCKER_QUERFORMAT
-            Me.tbxRandLinks.Text = CStr(1)
-            Me.tbxRandOben.Text = CStr(1)
-            Me.tbxRandRechts.Text = CStr(1)
-            Me.tbxRandUnten.Text = CStr(1)
+            Me.tbxRandLinks.Text = "1"
+            Me.tbxRandOben.Text = "1"
+            Me.tbxRandRechts.Text = "1"
+            Me.tbxRandUnten.Text = "1"
             '
             'Schrift
             Me.lblSchriftfamilie.Text = "Arial"
-            Me.tbxSchriftgrösse.Text = CStr(7)
+            Me.tbxSchriftgrösse.Text = "7"
             '
             'Teilmengen-Kalender
             Me.chkKalVonBis.Checked = False
@@ -516,10 +511,10 @@ Public Class frmDrucken
                 ' The (Kopfzeile1, Kopfzeile2) pairs map to positions in Kalenderköpfe, so this
                 ' list must follow the array order. Any other pair leaves -1, which shows no
                 ' header, and the page count then fails with "Kalenderkopf ungültig".
-                If .Kopfzeile1 = 0 And .Kopfzeile2 = 0 Then Kkopf = 0
-                If .Kopfzeile1 = 0 And .Kopfzeile2 = 1 Then Kkopf = 1
-                If .Kopfzeile1 = 1 And .Kopfzeile2 = 1 Then Kkopf = 2
-                If .Kopfzeile1 = 1 And .Kopfzeile2 = 2 Then Kkopf = 3
+                If .Kopfzeile1 = KALENDERKOPF_1_MONAT And .Kopfzeile2 = KALENDERKOPF_2_TAG Then Kkopf = 0
+                If .Kopfzeile1 = KALENDERKOPF_1_MONAT And .Kopfzeile2 = KALENDERKOPF_2_WOCHE Then Kkopf = 1
+                If .Kopfzeile1 = KALENDERKOPF_1_JAHR And .Kopfzeile2 = KALENDERKOPF_2_WOCHE Then Kkopf = 2
+                If .Kopfzeile1 = KALENDERKOPF_1_JAHR And .Kopfzeile2 = KALENDERKOPF_2_MONAT Then Kkopf = 3
                 Me.cbxKalenderKopf.SelectedIndex = Kkopf
                 '
                 Dim Kskala As Integer = -1
@@ -535,10 +530,10 @@ Public Class frmDrucken
                 Me.cbxKalenderSkalierung.SelectedIndex = Kskala
                 '
                 Me.rbtnAuto.Checked = True
-                If .Kopfzeile2 = 0 Then
+                If .Kopfzeile2 = KALENDERKOPF_2_TAG Then
                     Select Case .KopfTageseinteilung
-                        Case 1 : Me.rbtnErzwingen.Checked = True
-                        Case 2 : Me.rbtnUnterdrücken.Checked = True
+                        Case clsTP_Print.enumTerminKopfZeile2_TE.AllesAnzeigen : Me.rbtnErzwingen.Checked = True
+                        Case clsTP_Print.enumTerminKopfZeile2_TE.OhneWESA : Me.rbtnUnterdrücken.Checked = True
                         Case Else : Me.rbtnAuto.Checked = True
                     End Select
                 Else
@@ -670,9 +665,9 @@ Public Class frmDrucken
                 FaktorTag = x.FT
                 FaktorTagP = x.FTP(Skalierung)
                 '
-                If Kopfzeile2 = 0 Then
-                    If Me.rbtnErzwingen.Checked Then Tageseinteilung = 1
-                    If Me.rbtnUnterdrücken.Checked Then Tageseinteilung = 2
+                If Kopfzeile2 = KALENDERKOPF_2_TAG Then
+                    If Me.rbtnErzwingen.Checked Then Tageseinteilung = clsTP_Print.enumTerminKopfZeile2_TE.AllesAnzeigen
+                    If Me.rbtnUnterdrücken.Checked Then Tageseinteilung = clsTP_Print.enumTerminKopfZeile2_TE.OhneWESA
                 End If
             End If
             .Kopfzeile1 = Kopfzeile1
@@ -798,9 +793,9 @@ Public Class frmDrucken
                 .KalKopf_Zeile2_TE = 0
                 ' Day subdivision applies only when the second header row is days. Otherwise it
                 ' stays 0, whatever the radio buttons show.
-                If .KalKopf_Zeile2 = 0 Then
-                    If Me.rbtnErzwingen.Checked Then .KalKopf_Zeile2_TE = 1
-                    If Me.rbtnUnterdrücken.Checked Then .KalKopf_Zeile2_TE = 2
+                If .KalKopf_Zeile2 = KALENDERKOPF_2_TAG Then
+                    If Me.rbtnErzwingen.Checked Then .KalKopf_Zeile2_TE = clsTP_Print.enumTerminKopfZeile2_TE.AllesAnzeigen
+                    If Me.rbtnUnterdrücken.Checked Then .KalKopf_Zeile2_TE = clsTP_Print.enumTerminKopfZeile2_TE.OhneWESA
                 End If
                 'Kalender
                 .NichtAufSeitenbreiteVerbreitern = Me.chkSeitenbreite.Checked
