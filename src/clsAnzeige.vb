@@ -38,13 +38,13 @@ Public Class clsAnzeige
 
     Private mDarstellungTextInGrafik As Boolean
 
-    Private font_Arial9 As Font = New Font("Segoe UI", 9)
-    Private font_Arial8 As Font = New Font("Segoe UI", 8)
+    Private font_SegoeUI9 As Font = New Font("Segoe UI", 9)
+    Private font_SegoeUI8 As Font = New Font("Segoe UI", 8)
     Private font_Black As New SolidBrush(Color.Black)
     Private font_DarkRed As New SolidBrush(Color.DarkRed)
     Private font_Gray As New SolidBrush(Color.Gray)
 
-    Private font_Arial9_bold As Font = New Font("Segoe UI", 9, FontStyle.Bold)
+    Private font_SegoeUI9_bold As Font = New Font("Segoe UI", 9, FontStyle.Bold)
 
     Private pen_LightGray As Pen = New Pen(Brushes.LightGray)
     Private pen_Gray As Pen = New Pen(Brushes.Gray)
@@ -290,7 +290,7 @@ Public Class clsAnzeige
         Dim ss As String
         Dim ssMaxLen As Integer
 
-        g.FillRectangle(mTabK_Background_Color, 0, 0, mTabK_Breite - 0, mTabK_Höhe)
+        g.FillRectangle(mTabK_Background_Color, 0, 0, mTabK_Breite, mTabK_Höhe)
 
         'Vertikale Linien
         For iSp = 1 To mSpalten.Length - 1
@@ -312,11 +312,11 @@ Public Class clsAnzeige
                 ' Characters are removed from the end until the title fits the column width less 5
                 ' px. An empty string stops the loop.
                 While Not ss = ""
-                    If g.MeasureString(ss, font_Arial9).Width <= ssMaxLen Then Exit While
+                    If g.MeasureString(ss, font_SegoeUI9).Width <= ssMaxLen Then Exit While
                     ss = ss.Substring(0, ss.Length - 1)
                 End While
             End If
-            g.DrawString(ss, font_Arial9, font_Black, x0, y0)
+            g.DrawString(ss, font_SegoeUI9, font_Black, x0, y0)
         Next iSp
 
     End Sub
@@ -442,7 +442,6 @@ Public Class clsAnzeige
         sGesamtPuffer = Nothing
 
         Dim ErstesDatumSpalte As Integer = 1   'VAnfang und Ende in 2 Zeilen
-        ErstesDatumSpalte = 1
 
         With E
             ' A summary task without Teilvorgänge shows only its number.
@@ -629,9 +628,9 @@ Public Class clsAnzeige
                                         Optional ByVal Fettdruck As Boolean = False)
         Dim f1 As Font
         If Fettdruck Then
-            f1 = font_Arial9_bold
+            f1 = font_SegoeUI9_bold
         Else
-            f1 = font_Arial9
+            f1 = font_SegoeUI9
         End If
 
         Dim xExp As Integer = 0
@@ -667,9 +666,9 @@ Public Class clsAnzeige
 
         Dim f1 As Font
         If Fettdruck Then
-            f1 = font_Arial9_bold
+            f1 = font_SegoeUI9_bold
         Else
-            f1 = font_Arial9
+            f1 = font_SegoeUI9
         End If
         Dim b1 As SolidBrush
         If mGP0_markieren Then
@@ -718,7 +717,7 @@ Public Class clsAnzeige
 
 
     Public Sub Anzeigen_Kalender_Kopf(ByVal g As Graphics)
-        g.FillRectangle(mTabK_Background_Color, 0, 0, mKalK_Breite - 0, mKalK_Höhe)
+        g.FillRectangle(mTabK_Background_Color, 0, 0, mKalK_Breite, mKalK_Höhe)
 
         'Horizontale Linien
         For i As Integer = 1 To mKalK_Zeilenanzahl - 1
@@ -760,7 +759,7 @@ Public Class clsAnzeige
             Else
                 sS = Datum.ToString("MMM yy")
             End If
-            g.DrawString(sS, font_Arial9, font_Black, px + 4, 2)
+            g.DrawString(sS, font_SegoeUI9, font_Black, px + 4, 2)
         End If
 
 
@@ -783,16 +782,16 @@ Public Class clsAnzeige
             Dim sS As String
             sS = Datum.Day.ToString + "."
 
-            Dim z20AndFirstOfMonth As Boolean
+            Dim TagBeschriften As Boolean
             If mPixels_Pro_Tag >= 20 Then
-                z20AndFirstOfMonth = True
+                TagBeschriften = True
             Else
-                z20AndFirstOfMonth = (Datum.DayOfWeek = System.DayOfWeek.Monday)
+                TagBeschriften = (Datum.DayOfWeek = System.DayOfWeek.Monday)
             End If
 
-            If z20AndFirstOfMonth Then
+            If TagBeschriften Then
                 g.DrawLine(pG, x, y, x, mKalK_Höhe - 1)
-                g.DrawString(sS, font_Arial8, pB, x + 2, y + 2)
+                g.DrawString(sS, font_SegoeUI8, pB, x + 2, y + 2)
             End If
 
         Else
@@ -802,7 +801,7 @@ Public Class clsAnzeige
                 pG = pen_Black
                 g.DrawLine(pG, x, y, x, mKalK_Höhe - 1)
                 sS = String.Format("W {0}", sS)
-                g.DrawString(sS, font_Arial8, font_Black, x + 2, y + 2)
+                g.DrawString(sS, font_SegoeUI8, font_Black, x + 2, y + 2)
             End If
 
         End If
@@ -929,23 +928,23 @@ Public Class clsAnzeige
                 Dim E As clsTP.E_Element = gDok(iE)
                 Dim y As Single = nZ * mKal_Zeilenhöhe
                 nZ = nZ + 1
-                Dim EndStartMeilenstein As Date
-                Dim EndMeilenstein As Date
+                Dim Anfang As Date
+                Dim Ende As Date
                 Dim mstein As Boolean = False  'Kennz Meilenstein
                 With gDok(iE)
-                    EndStartMeilenstein = gDok.DatumVon(iE)
+                    Anfang = gDok.DatumVon(iE)
                     ' A duration of 0 makes a milestone, except for summary tasks. Summary tasks
                     ' always get a bar from their start to their end date.
                     If .Dauer > 0 Or gDok.ElementTyp(iE) = clsTP.enumElementTyp.Sammelvorgang Then
-                        EndMeilenstein = gDok.DatumBis(iE)
+                        Ende = gDok.DatumBis(iE)
                         ' A summary task whose end lies before its start is clamped to its start,
                         ' so its bar is still one day wide.
-                        If gDok.ElementTyp(iE) = clsTP.enumElementTyp.Sammelvorgang AndAlso EndMeilenstein < EndStartMeilenstein Then
-                            EndMeilenstein = EndStartMeilenstein
+                        If gDok.ElementTyp(iE) = clsTP.enumElementTyp.Sammelvorgang AndAlso Ende < Anfang Then
+                            Ende = Anfang
                         End If
                     Else
                         mstein = True
-                        EndMeilenstein = EndStartMeilenstein
+                        Ende = Anfang
                     End If
                 End With
 
@@ -956,7 +955,7 @@ Public Class clsAnzeige
                     Dim Xstein As Single
                     ' Milestones sit on the left edge of their start day, not in the middle of the
                     ' day cell.
-                    Xstein = (EndStartMeilenstein - mKalenderStart).Days * mPixels_Pro_Tag
+                    Xstein = (Anfang - mKalenderStart).Days * mPixels_Pro_Tag
                     x1 = Xstein
                     x2 = Xstein
                     Dim b As SolidBrush = brush_Meilenstein
@@ -989,10 +988,10 @@ Public Class clsAnzeige
                     _KalBlk_Anz = _KalBlk_Anz + 1
                 Else
 
-                    x1 = (EndStartMeilenstein - mKalenderStart).Days * mPixels_Pro_Tag
+                    x1 = (Anfang - mKalenderStart).Days * mPixels_Pro_Tag
                     ' One day is added so the bar covers the end day. Start = end gives a bar
                     ' exactly mPixels_Pro_Tag wide.
-                    x2 = (EndMeilenstein - mKalenderStart).Days * mPixels_Pro_Tag + mPixels_Pro_Tag
+                    x2 = (Ende - mKalenderStart).Days * mPixels_Pro_Tag + mPixels_Pro_Tag
 
                     'Balken
                     Dim B2 As SolidBrush
@@ -1025,8 +1024,7 @@ Public Class clsAnzeige
                         If gDok(iE).Verbergen Then
                             Y1 = bY + (bH - p0) / 2
                         Else
-                            Y1 = bY
-                            Y1 = Y1 + p1 / 2
+                            Y1 = bY + p1 / 2
                         End If
                         g.FillRectangle(B2, bX, Y1, bW, p0)
                         Dim Ys As Single = bY + p1 / 2
@@ -1045,7 +1043,7 @@ Public Class clsAnzeige
                         ' FTage flag is set. Otherwise the bar is one solid rectangle.
                         Dim Balkenfuellung As Boolean = (gDok.TP.Doc.Opt_LBFT Or gDok.TP.Doc.Opt_LBWE) And Not E.FTage
                         If Balkenfuellung Then
-                            p_Anzeigen_Kalender_Elemente_Balken(g, B2, bX, bY, bW, bH, x1, x2, mPixels_Pro_Tag, EndStartMeilenstein, gDok.TP.Doc.Opt_LBFT, gDok.TP.Doc.Opt_LBWE)
+                            p_Anzeigen_Kalender_Elemente_Balken(g, B2, bX, bY, bW, bH, x1, x2, mPixels_Pro_Tag, Anfang, gDok.TP.Doc.Opt_LBFT, gDok.TP.Doc.Opt_LBWE)
                         Else
                             'Balken als Rechteck/Quadrat; immer
 
@@ -1059,7 +1057,7 @@ Public Class clsAnzeige
                             If E.FTage Then
                                 sD = sD + "*"
                             End If
-                            Dim sS As SizeF = g.MeasureString(sD, font_Arial9)
+                            Dim sS As SizeF = g.MeasureString(sD, font_SegoeUI9)
                             Dim sX As Single = bX + (bW - sS.Width) / 2.0F
                             Dim sY As Single = bY + (bH - sS.Height) / 2.0F
 
@@ -1080,9 +1078,9 @@ Public Class clsAnzeige
                             ' both sides. On dark solid bars it is white on a black shadow.
                             If Balkenfuellung Or fav1 Then
 
-                                g.DrawString(sD, font_Arial9, Brushes.White, sX - 1, sY - 1)
-                                g.DrawString(sD, font_Arial9, Brushes.White, sX + 1, sY + 1)
-                                g.DrawString(sD, font_Arial9, Brushes.Black, sX, sY)
+                                g.DrawString(sD, font_SegoeUI9, Brushes.White, sX - 1, sY - 1)
+                                g.DrawString(sD, font_SegoeUI9, Brushes.White, sX + 1, sY + 1)
+                                g.DrawString(sD, font_SegoeUI9, Brushes.Black, sX, sY)
                             Else
 
                                 Dim fg_font As Brush = Brushes.Black
@@ -1097,8 +1095,8 @@ Public Class clsAnzeige
                                         End If
                                     End If
                                 End If
-                                g.DrawString(sD, font_Arial9, fg_back, sX + 1, sY + 1)
-                                g.DrawString(sD, font_Arial9, fg_font, sX, sY)
+                                g.DrawString(sD, font_SegoeUI9, fg_back, sX + 1, sY + 1)
+                                g.DrawString(sD, font_SegoeUI9, fg_font, sX, sY)
                             End If
                         End If
 
@@ -1131,7 +1129,7 @@ Public Class clsAnzeige
                     Dim y1 As Single
                     Dim txt As String
                     'Ab Textstart Anzeigenfenster?
-                    x = x2 - dx + mKal_Zeilenhöhe - 0
+                    x = x2 - dx + mKal_Zeilenhöhe
 
                     y1 = y + 1
 
@@ -1143,7 +1141,7 @@ Public Class clsAnzeige
                     'Text anzeigen
                     txt = gDok(iE).TextInGrafik
 
-                    g.DrawString(txt, font_Arial9, brush_Black, x, y1)
+                    g.DrawString(txt, font_SegoeUI9, brush_Black, x, y1)
 
                 End If
 
@@ -1590,22 +1588,22 @@ Public Class clsAnzeige
     Private Function p_Zeilenhöhe(ByVal g As Graphics) As Integer
         Dim h As Integer
         ' The row height is the measured height of "0" in the table font plus 2 px, rounded up.
-        h = CInt(Math.Ceiling(g.MeasureString("0", font_Arial9).Height + 2))
+        h = CInt(Math.Ceiling(g.MeasureString("0", font_SegoeUI9).Height + 2))
         Return h
     End Function
     Private Function p_Zeichenbreite(ByVal g As Graphics) As Integer
 
         Dim l As Integer    'Länge für Zeicheninhalt
-        l = CInt(Math.Ceiling(g.MeasureString("0", font_Arial9).Width + 2))  'Pixel
+        l = CInt(Math.Ceiling(g.MeasureString("0", font_SegoeUI9).Width + 2))  'Pixel
 
         Return l 'pixel
     End Function
 
     Private Sub p_KalenderScrollbarAnzeigen(ByVal ZeilenTabelle As Integer, ByVal ZeilenDaten As Integer)
-        Dim mKalenderZusatzZeilen As Integer = 3     'sichtbare Bereiche im Kalender nach unten verlängern
+        Dim KalenderZusatzZeilen As Integer = 3     'sichtbare Bereiche im Kalender nach unten verlängern
         ' If all rows plus the 3 padding rows fit, the scrollbar is disabled and the view is
         ' forced back to the first row.
-        If ZeilenDaten + mKalenderZusatzZeilen <= ZeilenTabelle Then
+        If ZeilenDaten + KalenderZusatzZeilen <= ZeilenTabelle Then
             If _VScrollBar.Enabled = True Then
                 _VScrollBar.Enabled = False
             End If
@@ -1638,8 +1636,8 @@ Public Class clsAnzeige
                 ' and then LargeChange is added. With 40 data rows and 20 visible rows: Maximum =
                 ' 22 + 5 = 27. The reachable top row is 27 - 5 + 1 = 23 = 40 + 3 - 20, so 3 blank
                 ' rows can show below the last element.
-                .Maximum = mZeilenDaten + mKalenderZusatzZeilen - mZeilenTabelle - 1
-                .Maximum += .LargeChange - 0
+                .Maximum = mZeilenDaten + KalenderZusatzZeilen - mZeilenTabelle - 1
+                .Maximum += .LargeChange
 
                 ' A previous top row is kept only if it still lies inside the new range. Otherwise
                 ' the view jumps back to row 0.
@@ -1656,14 +1654,14 @@ Public Class clsAnzeige
 #Region "SetGet"
     Public Property Kalender_Skalierung As Integer
         Get
-            Return (mPixels_Pro_Tag - 0) \ 2
+            Return mPixels_Pro_Tag \ 2
         End Get
         Set(value As Integer)
             ' The scale is clamped to 1..10 and stored as 2..20 pixels per day. The getter returns
             ' half. The constructor's 10 px corresponds to scale 5.
             If value < 1 Then value = 1
             If value > 10 Then value = 10
-            mPixels_Pro_Tag = 0 + (value * 2)
+            mPixels_Pro_Tag = value * 2
         End Set
     End Property
     Public Property KalenderStart As Date
