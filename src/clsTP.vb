@@ -1504,8 +1504,7 @@ Public Class clsTP
          ' Val reads only a leading number, with "." as decimal separator whatever the culture,
          ' matching Str on writing. Example: "12.5" reads as 12.5 and "12,5" as 12. Unparsable
          ' text gives 0.
-         Dim d As Double = CDbl(Val(s))
-         Return d
+         Return Val(s)
       Catch ex As Exception
       End Try
       Return Nothing
@@ -1524,8 +1523,7 @@ Public Class clsTP
 
    Private Function p_TP_CSng(ByVal s As String) As Single
       Try
-         Dim d As Single = CSng(Val(s))
-         Return d
+         Return CSng(Val(s))
       Catch ex As Exception
       End Try
       Return Nothing

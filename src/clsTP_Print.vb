@@ -1483,13 +1483,13 @@ Public Class clsTP_Print
 
         ' The start label at the left edge is left out when the first boundary is closer than 9
         ' character widths, so the two labels do not overlap.
-        Dim NameBetreffingMonat As Boolean = True
+        Dim BeschriftungAmAnfang As Boolean = True
         If bolMonatFound Then
             If x1min - mKalKopf_Location.X < Par.KalZeichenbreite * 9 Then
-                NameBetreffingMonat = False
+                BeschriftungAmAnfang = False
             End If
         End If
-        If NameBetreffingMonat Then
+        If BeschriftungAmAnfang Then
             Dim tt As String = p_Drucke_KalKopf_Daten_Text_Zeile1(Par.KalDatumStart)
             Dim yT As Single = y0 + Par.KalZeilenY0zus
             If Text__Drucken Then

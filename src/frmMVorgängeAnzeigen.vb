@@ -88,18 +88,18 @@ Public Class frmMVorgängeAnzeigen
 
     Private Function p_ElementeSuchen() As Integer
         'Ergebnis: Anzahl Elemente
-        Dim mElementTyp As clsTP.enumElementTyp = gDok.ElementTyp(mElementIndex)	'2020-06-01/1.1.0: Elementtyp (Vorgang, STP, TTP) fortlaufen- der Punkt .Element entfernt!
-        Dim mAnzahl As Integer
+        Dim ElementTyp As clsTP.enumElementTyp = gDok.ElementTyp(mElementIndex)	'2020-06-01/1.1.0: Elementtyp (Vorgang, STP, TTP) fortlaufen- der Punkt .Element entfernt!
+        Dim Anzahl As Integer
 
         ' Sub-tasks follow their group directly. Example: a group at index 10 with 3 sub-tasks
         ' gives 11..13.
-        If mElementTyp = clsTP.enumElementTyp.Sammelvorgang Then
-            mAnzahl = gDok.AnzahlTeilvorgängeInSammelvorgang(mElementIndex) 'Aktueller Sammelvorgang
-            If mAnzahl = 0 Then Return 0
+        If ElementTyp = clsTP.enumElementTyp.Sammelvorgang Then
+            Anzahl = gDok.AnzahlTeilvorgängeInSammelvorgang(mElementIndex) 'Aktueller Sammelvorgang
+            If Anzahl = 0 Then Return 0
 
             mEIx_Von = mElementIndex + 1
-            mEIx_Bis = mEIx_Von + mAnzahl - 1
-            Return mAnzahl
+            mEIx_Bis = mEIx_Von + Anzahl - 1
+            Return Anzahl
         End If
 
 
@@ -108,7 +108,7 @@ Public Class frmMVorgängeAnzeigen
         mEIx_Von = mElementIndex
         ' Walks back while the previous element has the same type and stops at index 0.
         Do Until mEIx_Von = 0
-            If gDok.ElementTyp(mEIx_Von - 1) <> mElementTyp Then Exit Do
+            If gDok.ElementTyp(mEIx_Von - 1) <> ElementTyp Then Exit Do
             mEIx_Von -= 1
         Loop
 
@@ -117,11 +117,11 @@ Public Class frmMVorgängeAnzeigen
         ' Walks forward to the last element. Example: indices 5..8 share a type and 6 is selected,
         ' so Von=5, Bis=8 and the count is 4.
         Do Until mEIx_Bis = gDok.ElementAnzahl - 1
-            If gDok.ElementTyp(mEIx_Bis + 1) <> mElementTyp Then Exit Do
+            If gDok.ElementTyp(mEIx_Bis + 1) <> ElementTyp Then Exit Do
             mEIx_Bis += 1
         Loop
-        mAnzahl = mEIx_Bis - mEIx_Von + 1
-        Return mAnzahl
+        Anzahl = mEIx_Bis - mEIx_Von + 1
+        Return Anzahl
     End Function
 
 

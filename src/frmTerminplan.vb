@@ -63,7 +63,7 @@ Public Class frmTerminplan
         Return mÜbernommen
     End Function
 
-    Private Sub frmDokument_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmTerminplan_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
@@ -279,7 +279,6 @@ Public Class frmTerminplan
     End Function
 
     Private Function p_DateAsString(ByVal Datum As DateTime) As String
-        If Datum = Nothing Then Return Nothing
         If Datum = Nothing Then Return Nothing
         ' Stored in a fixed format so that it does not depend on the display culture used in the
         ' grid.

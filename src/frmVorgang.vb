@@ -501,7 +501,7 @@ Public Class frmVorgang
 
             If col <> Nothing Then
                 ' ColorDialog custom colours use 0xBBGGRR. R=0x12, G=0x34, B=0x56 gives 0x563412.
-                Dim NewBGR As Integer = CInt(col.B * 65536 + col.G * 256 + col.R)
+                Dim NewBGR As Integer = col.B * 65536 + col.G * 256 + col.R
                 ' Prüfen auf Doppelter Eintrag
                 Dim dblItem As Boolean = False
                 For I2 As Integer = 0 To CCAnz - 1 Step 1
